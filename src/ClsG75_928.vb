@@ -1,0 +1,35 @@
+Public Class ClsG75_928
+    Inherits ClsG75
+    ''' <summary>
+    ''' Reads the current line, not the next one, with no subprogram branch. Missing Z or E get no
+    ''' default here.
+    ''' </summary>
+    Public Overrides Sub G75Data()
+        Dim prgLns() As String = Split(frmMain.clsRunPrg1.prgLns(frmMain.clsRunPrg1.runNumber), " ")
+
+        D0 = Dnow
+        L0 = Lnow
+
+        For i As Short = 0 To UBound(prgLns)
+            Dim v As String = prgLns(i).Substring(1)
+            Select Case prgLns(i)(0)
+                Case "X"
+                    D2 = v
+                Case "Z"
+                    L2 = v
+                Case "E"
+                    Dim cutStep As Single = v
+                    ' E is given in mm, e.g. E2.5 becomes Q2 = 2500.
+                    Q2 = cutStep * 1000
+                Case "F"
+                    If mG_98 = "98" Then
+                        Fm0 = v
+                        mF = Str(Fm0)
+                    ElseIf mG_98 = "99" Then
+                        Fm0 = v * lineAll.mS
+                        mF = Str(Fm0)
+                    End If
+            End Select
+        Next
+    End Sub
+End Class
