@@ -9,11 +9,11 @@ Public Class ClsG72
         Dim LD As Single
         Dim runNo As Object
 
-        LEnd = G71Data(0).Ln + W2
+        LEnd = G71Data_1(0).Ln + W2
 
         moveType.Dnow = D0 : moveType.Lnow = L0
 
-        If G71Data(0).Dn > G71Data(UBound(G71Data)).Dn Then Inside = False Else Inside = True
+        If G71Data_1(0).Dn > G71Data_1(UBound(G71Data_1)).Dn Then Inside = False Else Inside = True
 
         ' Facing passes step along L by -W1 from L0-W1-W2 to LEnd. With L0=2, W1=1, W2=0 and a
         ' first contour L of -2, LD takes 1, 0, -1, -2.
@@ -32,13 +32,13 @@ Public Class ClsG72
             If reset Then Exit Sub
         Next LD
 
-        For i = 0 To UBound(G71Data)
-            moveType.mvType = G71Data(i).Gcd
-            moveType.Dnext = G71Data(i).Dn + U2
-            moveType.Lnext = G71Data(i).Ln + W2
-            moveType.Rc = G71Data(i).Rn
+        For i = 0 To UBound(G71Data_1)
+            moveType.mvType = G71Data_1(i).Gcd
+            moveType.Dnext = G71Data_1(i).Dn + U2
+            moveType.Lnext = G71Data_1(i).Ln + W2
+            moveType.Rc = G71Data_1(i).Rn
             ' The contour's own feed is used only when there is no finishing allowance.
-            If U2 = 0 And W2 = 0 Then moveType.Fm0 = G71Data(i).Fn
+            If U2 = 0 And W2 = 0 Then moveType.Fm0 = G71Data_1(i).Fn
             moveType.main()
             ' A reset exits at once, skipping the return to the start and the runNumber jump.
             If reset Then Exit Sub
@@ -57,41 +57,41 @@ Public Class ClsG72
 
     Function calD(ByVal L As Single) As Single
 
-        If L > G71Data(UBound(G71Data)).Ln Then
-            calD = G71Data(UBound(G71Data)).Dn + W2
+        If L > G71Data_1(UBound(G71Data_1)).Ln Then
+            calD = G71Data_1(UBound(G71Data_1)).Dn + W2
             Exit Function
         End If
 
-        For i As Short = 0 To UBound(G71Data)
-            If L <= G71Data(i).Ln Then
-                Select Case G71Data(i).Gcd
+        For i As Short = 0 To UBound(G71Data_1)
+            If L <= G71Data_1(i).Ln Then
+                Select Case G71Data_1(i).Gcd
                     Case "00", "01"
                         If i > 0 Then
                             ' Skips segments with no length in L, which would divide by zero.
-                            If G71Data(i).Ln = G71Data(i - 1).Ln Then Continue For
-                            If G71Data(i).Dn = G71Data(i - 1).Dn Then calD = G71Data(i).Dn : Exit Function
+                            If G71Data_1(i).Ln = G71Data_1(i - 1).Ln Then Continue For
+                            If G71Data_1(i).Dn = G71Data_1(i - 1).Dn Then calD = G71Data_1(i).Dn : Exit Function
                             Dim del As Single
                             ' del is the radius change per unit L. From (D20, L0) to (D30, L10) at
                             ' L=4: del=0.5, calD=30-6*0.5*2=24.
-                            del = (G71Data(i).Dn - G71Data(i - 1).Dn) / 2 / (G71Data(i).Ln - G71Data(i - 1).Ln)
-                            calD = G71Data(i).Dn - (G71Data(i).Ln - L) * del * 2
+                            del = (G71Data_1(i).Dn - G71Data_1(i - 1).Dn) / 2 / (G71Data_1(i).Ln - G71Data_1(i - 1).Ln)
+                            calD = G71Data_1(i).Dn - (G71Data_1(i).Ln - L) * del * 2
                             Exit Function
                         End If
                     Case "03", "02"
                         Dim L_Yy As Single
                         Dim Nk(3) As Single
                         Dim Q_RC As Single
-                        Q_RC = G71Data(i).Rn
+                        Q_RC = G71Data_1(i).Rn
 
-                        If G71Data(i).Gcd = "03" Then Nk = calC.calCircle(G71Data(i - 1).Dn, G71Data(i).Dn, G71Data(i - 1).Ln, G71Data(i).Ln, Q_RC, 3)
-                        If G71Data(i).Gcd = "02" Then Nk = calC.calCircle(G71Data(i - 1).Dn, G71Data(i).Dn, G71Data(i - 1).Ln, G71Data(i).Ln, Q_RC, 2)
+                        If G71Data_1(i).Gcd = "03" Then Nk = calC.calCircle(G71Data_1(i - 1).Dn, G71Data_1(i).Dn, G71Data_1(i - 1).Ln, G71Data_1(i).Ln, Q_RC, 3)
+                        If G71Data_1(i).Gcd = "02" Then Nk = calC.calCircle(G71Data_1(i - 1).Dn, G71Data_1(i).Dn, G71Data_1(i - 1).Ln, G71Data_1(i).Ln, Q_RC, 2)
 
                         ' Abs keeps Sqrt defined when L lies slightly outside the circle.
                         L_Yy = Math.Sqrt(Math.Abs(Q_RC * Q_RC - (L - Nk(0)) ^ 2))
                         moveType.startA = Nk(2) : moveType.endA = Nk(3)
-                        If G71Data(i).Gcd = "03" And moveType.startA >= CSng(Math.PI / 2) Then calD = (Nk(1) - L_Yy) * 2 : Exit Function
-                        If G71Data(i).Gcd = "02" And moveType.startA <= CSng(Math.PI / 2) Then calD = (Nk(1) + L_Yy) * 2 : Exit Function
-                        If G71Data(i).Gcd = "02" And moveType.endA >= CSng(Math.PI / 2) Then calD = (Nk(1) + L_Yy) * 2 : Exit Function
+                        If G71Data_1(i).Gcd = "03" And moveType.startA >= CSng(Math.PI / 2) Then calD = (Nk(1) - L_Yy) * 2 : Exit Function
+                        If G71Data_1(i).Gcd = "02" And moveType.startA <= CSng(Math.PI / 2) Then calD = (Nk(1) + L_Yy) * 2 : Exit Function
+                        If G71Data_1(i).Gcd = "02" And moveType.endA >= CSng(Math.PI / 2) Then calD = (Nk(1) + L_Yy) * 2 : Exit Function
                 End Select
             End If
         Next
@@ -108,7 +108,7 @@ Public Class ClsG73
         Dim LastY1, LastL1 As Single
         Dim runNo As Object
 
-        LastY1 = G71Data(0).Ln + W2
+        LastY1 = G71Data_1(0).Ln + W2
         moveType.Dnow = D0 : moveType.Lnow = L0
 
         If U1 > 0 Then Inside = False Else Inside = True
@@ -122,11 +122,11 @@ Public Class ClsG73
         For i = 1 To R1
             LastY1 = (U1 - A * i) * 2 + U2
             LastL1 = W1 - B * i + W2
-            For ii As Short = 0 To UBound(G71Data)
-                moveType.mvType = G71Data(ii).Gcd
-                moveType.Dnext = G71Data(ii).Dn + LastY1
-                moveType.Lnext = G71Data(ii).Ln + LastL1
-                moveType.Rc = G71Data(ii).Rn
+            For ii As Short = 0 To UBound(G71Data_1)
+                moveType.mvType = G71Data_1(ii).Gcd
+                moveType.Dnext = G71Data_1(ii).Dn + LastY1
+                moveType.Lnext = G71Data_1(ii).Ln + LastL1
+                moveType.Rc = G71Data_1(ii).Rn
                 moveType.main()
                 If reset Then Exit Sub
                 doEsp()

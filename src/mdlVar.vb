@@ -21,5 +21,6 @@ Module MdlVar
     Public reset As Boolean
     Public resetMsg As Boolean
     Public scrawSpeed As Single = 4
+    Public UW As Boolean
 
 End Module

@@ -1,0 +1,3 @@
+Public Class frmPrg
+    Public prgFileName As String = ""
+End Class

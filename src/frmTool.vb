@@ -1,0 +1,3 @@
+Public Class frmTool
+    Public Shared strToolName As String = ""
+End Class

@@ -1,0 +1,3 @@
+Public Class line_HncNew
+    Inherits Line_GSK980New
+End Class

@@ -1,0 +1,17 @@
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' lineAll.doCmdLine, the word parsing every interpreter runs first.
+''' </summary>
+Public Class LineParsingTests
+
+    <Fact>
+    Public Sub WordsGoToTheirAddressesAndDoubleSpacesAreSkipped()
+        Dim ln As New lineAll("G01  X20.5 Z-5 F100")
+        Assert.Equal("01", lineAll.strG)
+        Assert.Equal("20.5", lineAll.strX)
+        Assert.Equal("-5", lineAll.strZ)
+        Assert.Equal(100.0F, lineAll.mF)
+        Assert.False(lineAll.isSingle)
+    End Sub
+End Class
