@@ -57,6 +57,10 @@ Public Class ClsG71_2010
         v = vStart + sg * dv
         Do While dv > 0 And (v - vEnd) * sg < 0
             cuts = findCuts(v, pStart, openFirst)
+            ' 不是 G71Au：轨迹按单调处理，每刀只切到第一次碰到轨迹处，凹槽留给带余量的精车轨迹。
+            If Not G71Au And cuts.Count > 2 Then cuts.RemoveRange(2, cuts.Count - 2)
+            If Not G71Au And Not openFirst Then cuts.Clear()
+            If cuts.Count = 0 Then Exit Do
             For j As Integer = 0 To cuts.Count \ 2 - 1
                 If j = 0 And openFirst Then
                     ' 第一段从起点一侧开始：快速进到本层。
