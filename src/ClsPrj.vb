@@ -157,6 +157,7 @@ Public Class ClsPrj
 
         ' Tool names, X and Y are written as three unlabeled lines of Tmax space-separated values.
         ' readFile sizes its arrays from each line's field count.
+        tlnm = ""
         For n As Short = 0 To Tmax - 1
             If n = Tmax - 1 Then
                 tlnm = tlnm & tName(n) & vbCrLf

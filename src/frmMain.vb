@@ -26,6 +26,16 @@ Public Class frmMain
         If ClsBinFile.fileName <> "" Then ClsBinFile.writeFile_ModiTms()
 
         setNcType(My.Settings.ncType)
+        makeTool()
+        showBlankData()
+        cmbZero.SelectedIndex = 0
+        setBlank()
+    End Sub
+
+    ''' <summary>
+    ''' 按刀架类型建立刀具。
+    ''' </summary>
+    Private Sub makeTool()
         Select Case frmToolsType.toolsType
             Case 1
                 clstool1 = New ClsTool_a
@@ -37,9 +47,6 @@ Public Class frmMain
         选择排刀.Enabled = (frmToolsType.toolsType = 2) : 调整排刀.Enabled = (frmToolsType.toolsType = 2)
         调整刀具ToolStripMenuItem.Enabled = (frmToolsType.toolsType = 1)
         clstool1.main()
-        showBlankData()
-        cmbZero.SelectedIndex = 0
-        setBlank()
     End Sub
 
     ''' <summary>
@@ -247,6 +254,82 @@ Public Class frmMain
 
     Private Sub 调整排刀_Click(sender As System.Object, e As System.EventArgs) Handles 调整排刀.Click
         frmTLocatePD.Show()
+    End Sub
+
+    Private Sub 保存项目ToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles 保存项目ToolStripMenuItem.Click
+        Dim dlg As New SaveFileDialog
+        dlg.Title = "保存项目"
+        dlg.Filter = "项目文件|*.prj"
+        If dlg.ShowDialog() <> DialogResult.OK Then Exit Sub
+        ClsPrj.prjName = dlg.FileName
+        ClsPrj.readData()
+        ClsPrj.saveFile()
+    End Sub
+
+    Private Sub 打开项目ToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles 打开项目ToolStripMenuItem.Click
+        Dim dlg As New OpenFileDialog
+        dlg.Title = "打开项目"
+        dlg.Filter = "项目文件|*.prj"
+        If dlg.ShowDialog() <> DialogResult.OK Then Exit Sub
+        openProject(dlg.FileName)
+    End Sub
+
+    ''' <summary>
+    ''' 读入项目文件，恢复数控系统、刀具、毛坯与程序。
+    ''' </summary>
+    Public Sub openProject(ByVal fname As String)
+        ClsPrj.prjName = fname
+        ClsPrj.readFile()
+        setNcType(ClsPrj.NcTp)
+        frmToolsType.toolsType = ClsPrj.tType
+        For i As Short = 0 To UBound(ClsPrj.tName)
+            Select Case frmToolsType.toolsType
+                Case 0
+                    ClsTool.selTools(i) = ClsPrj.tName(i)
+                Case 1
+                    ClsTool_a.selTools(i) = ClsPrj.tName(i)
+                    frmTLocate.TLocate(i) = New Point(ClsPrj.tLx(i), ClsPrj.tLy(i))
+                Case 2
+                    ClsTool_b.selTools(i) = ClsPrj.tName(i)
+                    frmTLocatePD.TLocate(i) = New Point(ClsPrj.tLx(i), ClsPrj.tLy(i))
+            End Select
+        Next
+        Select Case frmToolsType.toolsType
+            Case 0
+                ClsTool.tB1 = ClsPrj.tb1 : ClsTool.tL1 = ClsPrj.tl1 : ClsTool.tB2 = ClsPrj.tb2 : ClsTool.tL2 = ClsPrj.tl2
+                ClsTool.tB3 = ClsPrj.tb3 : ClsTool.drD = ClsPrj.drd : ClsTool.holeL = ClsPrj.holel
+            Case 1
+                ClsTool_a.tB1 = ClsPrj.tb1 : ClsTool_a.tL1 = ClsPrj.tl1 : ClsTool_a.tB2 = ClsPrj.tb2 : ClsTool_a.tL2 = ClsPrj.tl2
+                ClsTool_a.tB3 = ClsPrj.tb3 : ClsTool_a.drD = ClsPrj.drd : ClsTool_a.holeL = ClsPrj.holel
+            Case 2
+                ClsTool_b.tB1 = ClsPrj.tb1 : ClsTool_b.tL1 = ClsPrj.tl1 : ClsTool_b.tB2 = ClsPrj.tb2 : ClsTool_b.tL2 = ClsPrj.tl2
+                ClsTool_b.tB3 = ClsPrj.tb3 : ClsTool_b.drD = ClsPrj.drd : ClsTool_b.holeL = ClsPrj.holel
+        End Select
+        makeTool()
+        showBlankData()
+        cmbZero.SelectedIndex = Math.Max(ClsPrj.ZZeroType - 1, 0)
+        setBlank()
+        frmPrg1.openFile(ClsPrj.prgName)
+    End Sub
+
+    ''' <summary>
+    ''' 工艺文件：工件名称与说明，保存为文本文件。
+    ''' </summary>
+    Private Sub 工艺文件ToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles 工艺文件ToolStripMenuItem.Click
+        If frmPrg1.prgFileName = "" Then
+            MsgBox("请先打开数控程序！", , "数控车模拟精灵提示：")
+            Exit Sub
+        End If
+        ClsPrj.wpName = InputBox("工件图号与名称：", "工艺文件", ClsPrj.wpName)
+        ClsPrj.mySay = InputBox("说明与提示：", "工艺文件", ClsPrj.mySay)
+        Dim dlg As New SaveFileDialog
+        dlg.Title = "保存工艺文件"
+        dlg.Filter = "工艺文件|*.txt"
+        If dlg.ShowDialog() <> DialogResult.OK Then Exit Sub
+        ClsPrj.prjTxtName = dlg.FileName
+        If clsRunPrg1 Is Nothing Then clsRunPrg1 = New ClsRunPrg(frmPrg1.prgFileName)
+        ClsPrj.readData()
+        ClsPrj.saveTxtFile()
     End Sub
 
     Private Sub 加工时间ToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles 加工时间ToolStripMenuItem.Click

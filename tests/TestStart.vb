@@ -58,6 +58,15 @@ Public Module TestStart
     ''' after 《恢复》, and runs it with the cycle-start button.
     ''' </summary>
     Public Function Run(ByVal ncType As Short, ByVal program As String, Optional ByVal subFiles As Dictionary(Of String, String) = Nothing) As String
+        Dim file As String = Open(ncType, program, subFiles)
+        Main.Command4.PerformClick()
+        Return file
+    End Function
+
+    ''' <summary>
+    ''' Run without the cycle start: the program is open, the tool at the reference point.
+    ''' </summary>
+    Public Function Open(ByVal ncType As Short, ByVal program As String, Optional ByVal subFiles As Dictionary(Of String, String) = Nothing) As String
         Begin()
         Dim items() As ToolStripMenuItem = {Main.nc0, Main.nc1, Main.nc2, Main.nc3, Main.nc4, Main.nc5, Main.nc6, Main.nc7, Main.nc8}
         items(ncType).PerformClick()
@@ -74,7 +83,6 @@ Public Module TestStart
         Main.恢复ToolStripMenuItem.PerformClick()
         Main.Command3.PerformClick()
         Boxes.Clear()
-        Main.Command4.PerformClick()
         Return file
     End Function
 End Module
