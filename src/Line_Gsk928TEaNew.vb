@@ -215,7 +215,7 @@ Public Class Line_Gsk928TEaNew
                 lineAll.mG_1 = "02"
             Case "03", "3"
                 lineAll.mG_1 = "03"
-            Case "32", "90", "92", "94"
+            Case "32", "33", "90", "92", "94"
                 lineAll.mG_1 = Gcode
             Case "98", "99"
                 lineAll.mG_98 = Gcode
