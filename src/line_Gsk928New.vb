@@ -141,6 +141,11 @@ Public Class line_Gsk928New
         End Select
     End Sub
 
+    ' The 928 family's keyword is lineAll's: Line_Gsk928TEaNew runs its if blocks.
+    Friend Overrides Sub setData()
+        keyWords = "if"
+    End Sub
+
     Public Overrides Sub findG(ByVal Gcode As String)
         Select Case Gcode
             Case "00", "0"
