@@ -285,7 +285,8 @@ Public Class Line_GSK980New
         If Esp Then Exit Sub
         moveType.mvType = 0
         moveType.Dnext = frmMain.refD
-        moveType.Lnext = frmMain.refL
+        ' refL is taken in the frame of offL_0, so a G50 shift does not move the reference point.
+        moveType.Lnext = frmMain.refL + frmMain.offL_0 - frmMain.offL
         moveType.main()
         mD = moveType.Dnext
         mL = moveType.Lnext
