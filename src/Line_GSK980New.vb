@@ -285,8 +285,7 @@ Public Class Line_GSK980New
         If Esp Then Exit Sub
         moveType.mvType = 0
         moveType.Dnext = frmMain.refD
-        ' refL is taken in the frame of offL_0, so a G50 shift does not move the reference point.
-        moveType.Lnext = frmMain.refL + frmMain.offL_0 - frmMain.offL
+        moveType.Lnext = frmMain.refL
         moveType.main()
         mD = moveType.Dnext
         mL = moveType.Lnext
@@ -294,7 +293,8 @@ Public Class Line_GSK980New
 
     ''' <summary>
     ''' G50 X Z: the current point takes these coordinates. The tool stays where it is drawn, so
-    ''' the Z shift goes into frmMain.offL (Line_Gsk928TEaNew.doG51 takes it back from offL_0).
+    ''' the Z shift goes into frmMain.offL (Line_Gsk928TEaNew.doG51 takes it back from offL_0), and
+    ''' the reference point's Z moves with the frame.
     ''' </summary>
     Public Sub doG50()
         If strX <> "" Then
@@ -306,6 +306,7 @@ Public Class Line_GSK980New
         If strZ <> "" Then
             Dim tmp As Single = moveType.Lnow - lookV(strZ)
             frmMain.offL = frmMain.offL + tmp
+            frmMain.refL = frmMain.refL - tmp
             moveType.Lnow = moveType.Lnow - tmp
             moveType.Lnext = moveType.Lnow
             mL = moveType.Lnow

@@ -251,6 +251,7 @@ Public Class Line_Gsk928TEaNew
         tmp = frmMain.offL_0 - frmMain.offL
         frmMain.txtLnow.Text = frmMain.txtLnow.Text - tmp
         frmMain.offL = frmMain.offL_0
+        frmMain.refL = frmMain.refL - tmp
         moveType.Lnow = moveType.Lnow - tmp
         moveType.Lnext = moveType.Lnext - tmp
     End Sub
