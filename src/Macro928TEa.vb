@@ -35,14 +35,16 @@ Public Class lineCode
                 Case "G"c, "M"c
                     GM = s
                 Case "X"c         '判断是 X 要取小数点前的数值
-                    D = CSng(s)
                     If ncType = 3 And UW Then
                         D += CSng(s)
+                    Else
+                        D = CSng(s)
                     End If
                 Case "Z"c         '判断是 Z 要取小数点前的数值
-                    L = CSng(s)
                     If ncType = 3 And UW Then
                         L += CSng(s)
+                    Else
+                        L = CSng(s)
                     End If
                 Case "U"c
                     D += CSng(s)
