@@ -96,14 +96,15 @@ Public Class line_HncNew
                 End If
                 mL = moveType.Lnext
             End If
-            ' R is the arc radius; I (G80, G82) and K (G81) are the taper of the cycles.
+            ' R is the arc radius; I (G80, G82) and K (G81) are the taper of the cycles, kept by
+            ' the blocks that repeat the cycle without its G code.
             Select Case mG_1
                 Case "02", "03"
                     If strR <> "" Then mR = lookV(strR)
                 Case "80", "82"
-                    If strI <> "" Then mR = lookV(strI)
+                    If strI <> "" Then mR = lookV(strI) Else If strG <> "" Then mR = 0
                 Case "81"
-                    If strK <> "" Then mR = lookV(strK)
+                    If strK <> "" Then mR = lookV(strK) Else If strG <> "" Then mR = 0
             End Select
             If Left(strF, 1) = "#" Or Left(strF, 1) = "[" Then
                 mF = lookV(strF)
