@@ -39,6 +39,72 @@ Public Class ClsTool
     End Sub
 
     ''' <summary>
+    ''' The built-in tools main() puts in slots 0 to 11; slot 12 is 用户自定义刀.
+    ''' </summary>
+    Friend Shared toolNames() As String = {"90度外园刀", "60度螺纹刀", "外园切槽刀", "30度螺纹刀", "60度内螺纹刀", "90度反向外园刀", _
+                                   "内孔切槽刀", "端面切槽刀", "30度外螺纹刀", "90度内孔刀", "钻头", "反向外园切断刀"}
+
+    ''' <summary>
+    ''' Fills toolData1 with the built-in outlines and, when frmTool.strToolName names a file, the
+    ''' user's tool in slot 12 (without a file slot 12 is the plain 90度外园刀).
+    ''' </summary>
+    Public Sub main()
+        Dim i As Int16
+        For i = 0 To 11
+            toolData1(i).Numb = i
+            toolData1(i).Name = toolNames(i)
+            toolData1(i).ArData = toolShape(toolNames(i), tB1, tL1, tB2, tL2, tB3, drD, holeL)
+        Next
+        toolData1(12).Numb = 12
+        toolData1(12).Name = "用户自定义刀"
+        toolData1(12).ArData = toolShape("90度外园刀", tB1, tL1, tB2, tL2, tB3, drD, holeL)
+        If frmTool.strToolName <> "" Then getToolData()
+    End Sub
+
+    ''' <summary>
+    ''' Seven-point outline of a built-in tool in drawing pixels (mm times frmMain.per), tip at 0,0,
+    ''' X toward +Z, Y away from the axis (the front side). External tools stand radially (shank
+    ''' width l2, length l1); bore tools and the drill lie along Z (length hl + l1, bar d / 2 - b1
+    ''' thick, drill diameter d). Unknown names give the 90度外园刀.
+    ''' </summary>
+    Friend Shared Function toolShape(ByVal name As String, ByVal b1 As Single, ByVal l1 As Single, ByVal b2 As Single, _
+                                     ByVal l2 As Single, ByVal b3 As Single, ByVal d As Single, ByVal hl As Single) As Point()
+        Dim w As Single = l2, g As Single = 4 * b1, lb As Single = hl + l1, tb As Single = d / 2 - b1
+        Dim h As Single = (w - b3) / 2 / Math.Tan(15 * Math.PI / 180), q As Single = b1
+        Dim v() As Single
+        Select Case name
+            Case "90度反向外园刀", "反向90度外园刀"
+                v = {0, 0, -w / 2, b1 / 2, -w, b1, -w, l1, 0, l1, 0, 2 * b1, 0, b1}
+            Case "60度螺纹刀"
+                v = {0, 0, w / 4, 0.433 * w, w / 2, 0.866 * w, w / 2, l1, -w / 2, l1, -w / 2, 0.866 * w, -w / 4, 0.433 * w}
+            Case "30度螺纹刀", "30度外螺纹刀"
+                v = {0, 0, b3 / 2, 0, w / 2, h, w / 2, l1, -w / 2, l1, -w / 2, h, -b3 / 2, 0}
+            Case "外园切槽刀"
+                v = {0, 0, b2, 0, b2, g, w, g, w, l1, 0, l1, 0, g}
+            Case "反向外园切断刀"
+                v = {0, 0, -b2, 0, -b2, 2 * g, -w, 2 * g, -w, l1, 0, l1, 0, 2 * g}
+            Case "端面切槽刀"
+                v = {0, 0, g + w, 0, g + w, l1, g, l1, g, b2, 0, b2, 0, b2 / 2}
+            Case "90度内孔刀"
+                v = {0, 0, 2 * b1, -b1, lb, -b1, lb, -b1 - tb, 0, -b1 - tb, 0, -b1, 0, -b1 / 2}
+            Case "60度内螺纹刀"
+                v = {0, 0, q, -1.732 * q, lb, -1.732 * q, lb, -1.732 * q - tb, -q, -1.732 * q - tb, -q, -1.732 * q, -q / 2, -0.866 * q}
+            Case "内孔切槽刀"
+                v = {0, 0, b2, 0, b2, -2 * b1, lb, -2 * b1, lb, -2 * b1 - tb, 0, -2 * b1 - tb, 0, -2 * b1}
+            Case "钻头"
+                v = {0, 0, 0.3 * d, -d / 2, lb, -d / 2, lb, d / 2, 0.3 * d, d / 2, 0.15 * d, d / 4, 0, 0}
+            Case Else '90度外园刀
+                v = {0, 0, w / 2, b1 / 2, w, b1, w, l1, 0, l1, 0, 2 * b1, 0, b1}
+        End Select
+        Dim p(6) As Point
+        For i As Int16 = 0 To 6
+            p(i).X = v(2 * i) * frmMain.per
+            p(i).Y = v(2 * i + 1) * frmMain.per
+        Next
+        Return p
+    End Function
+
+    ''' <summary>
     ''' t is a 1-based index into selTools, so "1" selects the first name. If no slot matches, pts
     ''' keeps the previous shape.
     ''' </summary>

@@ -18,6 +18,37 @@ Public Class ClsTool_b
     ''' </summary>
     Friend toolData1(15) As toolData
 
+    ''' <summary>
+    ''' The built-in gang tools main() puts in slots 0 to 5; 用户自定义刀A and B are slots 6 and 7.
+    ''' </summary>
+    Friend Shared toolNames$() = {"90度外园刀", "外园切槽刀", "90度内孔刀", "反向外园切断刀", "反向90度外园刀", "钻头"}
+
+    ''' <summary>
+    ''' Fills toolData1 with the gang tools' outlines (ClsTool.toolShape, sized from this class's
+    ''' values) and the user's tools A and B read from frmTool_B.strToolNameA/B when chosen; without
+    ''' a file they are the plain 90度外园刀.
+    ''' </summary>
+    Sub main()
+        For i As Short = 0 To 5
+            toolData1(i).Numb = i
+            toolData1(i).Name = toolNames(i)
+            toolData1(i).ArData = ClsTool.toolShape(toolNames(i), tB1, tL1, tB2, tL2, tB3, drD, holeL)
+        Next
+        Dim fn() As String = {frmTool_B.strToolNameA, frmTool_B.strToolNameB}
+        For i As Short = 0 To 1
+            toolData1(6 + i).Numb = 6 + i
+            toolData1(6 + i).Name = "用户自定义刀" & "AB".Substring(i, 1)
+            toolData1(6 + i).ArData = ClsTool.toolShape("90度外园刀", tB1, tL1, tB2, tL2, tB3, drD, holeL)
+            If fn(i) <> "" Then
+                If IO.File.Exists(fn(i)) Then
+                    toolData1(6 + i).ArData = getToolData(fn(i))
+                Else
+                    MsgBox("自定义刀具文件:" & fn(i) & vbCrLf & "不存在！以普通外园车刀代替用户自定义刀具。")
+                End If
+            End If
+        Next
+    End Sub
+
     Public Sub showTool(t$, Dnow!, Lnow!)
 
         ' t is a one-based tool number, so tool "1" gives index 0.

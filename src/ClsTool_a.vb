@@ -27,6 +27,22 @@ Public Class ClsTool_a
     Friend Shared selTools() As String = New String(7) {"90度外园刀", "60度螺纹刀", "外园切槽刀", "30度外螺纹刀",
         "60度内螺纹刀", "90度反向外园刀", "内孔切槽刀", "端面切槽刀"}
 
+    ''' <summary>
+    ''' Same outlines as ClsTool (slots 0 to 11, 用户自定义刀 in 12), sized from this class's values.
+    ''' </summary>
+    Public Sub main()
+        Dim i As Int16
+        For i = 0 To 11
+            toolData1(i).Numb = i
+            toolData1(i).Name = ClsTool.toolNames(i)
+            toolData1(i).ArData = ClsTool.toolShape(ClsTool.toolNames(i), tB1, tL1, tB2, tL2, tB3, drD, holeL)
+        Next
+        toolData1(12).Numb = 12
+        toolData1(12).Name = "用户自定义刀"
+        toolData1(12).ArData = ClsTool.toolShape("90度外园刀", tB1, tL1, tB2, tL2, tB3, drD, holeL)
+        If frmTool.strToolName <> "" Then getToolData()
+    End Sub
+
     Public Sub rovTool(ByVal t As String, ByVal dnow As Single, ByVal lnow As Single)
         If My.Settings.usedTimes > CLSLoga.firstTimes Then
             If CLSLoga.isReged = False Then
