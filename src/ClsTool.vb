@@ -35,8 +35,6 @@ Public Class ClsTool
         Dim ArData() As Point
     End Structure
 
-    Public Sub main()
-    End Sub
     Public Sub New()
     End Sub
 
