@@ -69,8 +69,8 @@ Public Class ClsFmtAll
                         Larr(i2) = Larr(i2) & Mid(arr(i2), i3, 1)
                     End If
                 Next
-                Larr(i2) = Larr(i2) & Right(arr(i2), 1)         '加入最后一个字符
-                If Right(arr(i2), 1) = ";" AndAlso Right(arr(i2), 2) <> " ;" Then Larr(i2) = Left(arr(i2), arr(i2).Length - 1) & " ;"
+                If arr(i2).Length > 2 Then Larr(i2) = Larr(i2) & Right(arr(i2), 1) '加入最后一个字符
+                If Right(arr(i2), 1) = ";" AndAlso Right(arr(i2), 2) <> " ;" Then Larr(i2) = Left(Larr(i2), Larr(i2).Length - 1) & " ;"
             End If
         Next
         Dim s As String = "", s2 As String
@@ -153,19 +153,19 @@ Public Class ClsFmtAll
 
         For i = 0 To UBound(Larr)
             For j = 0 To UBound(arr)
-                ' Only the first keyword found, in keywordStr order, is spaced on each line.
-                ' Replace acts on every occurrence of that keyword in the line.
+                ' Every keyword of the line is spaced, except one that ends a longer word (IF in
+                ' ENDIF). Replace acts on every occurrence of that keyword in the line.
                 index1 = InStr(Larr(i), arr(j))
                 ' When ncType is "0", GOTO is left unspaced.
                 If ncType = "0" And arr(j) = "GOTO" Then Continue For
                 If index1 > 0 Then
+                    If index1 > 1 AndAlso isAdress(Mid(Larr(i), index1 - 1, 1)) Then Continue For
                     If index1 > 1 AndAlso Mid(Larr(i), index1 - 1, 1) <> " " Then
                         Larr(i) = Replace(Larr(i), arr(j), " " & arr(j))
                     End If
                     index1 = InStr(Larr(i), arr(j))
-                    If index1 + Len(arr(j)) - 1 = Len(Larr(i)) OrElse Mid(Larr(i), index1 + Len(arr(j)), 1) = " " Then Exit For
+                    If index1 + Len(arr(j)) - 1 = Len(Larr(i)) OrElse Mid(Larr(i), index1 + Len(arr(j)), 1) = " " Then Continue For
                     Larr(i) = Replace(Larr(i), arr(j), arr(j) & " ")
-                    Exit For
                 End If
             Next
         Next
@@ -187,7 +187,7 @@ Public Class ClsFmtAll
         '处理比较符号前后加空格
         arr2 = Split(compStr)
         For l1 = 0 To UBound(Larr)
-            index1 = InStr(Larr(l1), "IF")
+            index1 = InStr(1, Larr(l1), "IF", CompareMethod.Text) : start = 0
             index2 = InStr(Larr(l1), "WHILE")
             If index1 > 0 Then start = index1
             ' If a line holds both IF and WHILE, the scan for comparison operators starts at
@@ -197,7 +197,8 @@ Public Class ClsFmtAll
             If start > 0 Then
                 For l2 = 0 To UBound(arr2)
                     index3 = InStr(start, Larr(l1), arr2(l2), CompareMethod.Text)
-                    If index3 > 4 And index3 > index2 Then
+                    ' LE inside WHILE itself (index2 + 3) is not a comparison word.
+                    If index3 > 4 And index3 > index2 + 3 Then
                         If Mid(Larr(l1), index3 - 1, 1) <> " " Then
                             Larr(l1) = Replace(Larr(l1), arr2(l2), " " & arr2(l2))
                         End If

@@ -15,7 +15,10 @@ Public Class frmPrg
     Public Sub openFile(ByVal fname As String)
         prgFileName = fname
         TextBox1.Text = My.Computer.FileSystem.ReadAllText(fname)
-        Me.Text = "程序：" & fname
+        '按当前数控系统加空格并检查，存回文件：运行的就是这段程序
+        Dim fmt As ClsFmtAll = ClsFmtAll.ofNcType(ncType, TextBox1.Text)
+        TextBox1.Text = fmt.main() : saveFile()
+        Me.Text = "程序：" & fname & If(fmt.checkErr, "（程序有错误）", "")
         Me.Show()
     End Sub
 
