@@ -5,8 +5,8 @@ Public Class TimeTests
 
     <Fact>
     Public Sub TimeOfFeedRapidAndToolChangeIsAddedUp()
-        ' From the reference point X100 Z50: a rapid to X20 Z0 (Z 50 mm at 6000 mm/min = 0.5 s,
-        ' X 40 mm radial at 3000 mm/min = 0.8 s: 0.8 s), then 50 mm at F100 mm/min = 30 s.
+        ' From the reference point a rapid to X20 Z0 takes the longer of its Z and X (radial)
+        ' times at 6000 and 3000 mm/min; then 50 mm at F100 mm/min is 30 s.
         TestStart.Open(0, "G98 G00 X20 Z0" & vbCrLf & "T0202" & vbCrLf & "G01 X20 Z-50 F100" & vbCrLf & "M30")
         Dim f As frmTime = Global.Elf2014.My.MyProject.Forms.frmTime
         f.Show()
@@ -14,9 +14,10 @@ Public Class TimeTests
         f.txtRapidVx.Text = "3000"
         f.Button1.PerformClick()
         f.Hide()
-        Assert.Equal(30.8, frmTime.allTime, 2)
+        Dim rapid As Double = Math.Max(Math.Abs(TestStart.RefL) / 6000, (TestStart.RefD - 20) / 2 / 3000) * 60
+        Assert.Equal(30 + rapid, frmTime.allTime, 2)
         Assert.Equal(1, frmTime.changeToolTimes)
         Assert.False(frmTime.onlyTime)
-        Assert.Contains("30.8", f.lblTime.Text)
+        Assert.Contains(Math.Round(frmTime.allTime, 1).ToString(), f.lblTime.Text)
     End Sub
 End Class

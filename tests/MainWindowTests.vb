@@ -1,0 +1,53 @@
+''' <summary>
+''' The start and the main window's run commands (frmMain, frmPrg, ClsRunPrg).
+''' </summary>
+Public Class MainWindowTests
+
+    Private Const prg As String = "G00 X30 Z2" & vbCrLf & "G01 Z-20 F100" & vbCrLf & "G01 X40" & vbCrLf & "M30"
+
+    <Fact>
+    Public Sub StartRunsTheTrialCheckAndARunEndsAtTheLastPoint()
+        TestStart.Begin()
+        Assert.True(Log)
+        Assert.Equal(1, Global.Elf2014.My.Settings.usedTimes)
+        TestStart.Run(0, prg)
+        Assert.Equal(40.0F, moveType.Dnow)
+        Assert.Equal(-20.0F, moveType.Lnow)
+        Assert.Contains("程序运行结束！", TestStart.Main.TextBox2.Text)
+        Assert.False(TestStart.Main.running)
+    End Sub
+
+    ''' <summary>
+    ''' Single-block mode waits after each block for the cycle-start button; a reset while it waits
+    ''' ends the run, and the next run starts clean.
+    ''' </summary>
+    <Fact>
+    Public Sub SingleBlockWaitsForCycleStartAndResetStopsTheRun()
+        TestStart.Begin()
+        Dim m As frmMain = TestStart.Main
+        Dim clicks As Integer = 0
+        Dim press As Button = m.Command4
+        Dim t As New Timer With {.Interval = 20}
+        AddHandler t.Tick, Sub()
+                               If m.running Then clicks += 1 : press.PerformClick()
+                           End Sub
+        m.单段ToolStripMenuItem.PerformClick()
+        t.Start()
+        Try
+            TestStart.Run(0, prg)
+            Assert.True(clicks >= 3)
+            Assert.Equal(-20.0F, moveType.Lnow)
+
+            press = m.Command1
+            TestStart.Run(0, prg)
+            Assert.Contains("系统复位！", m.TextBox2.Text)
+            Assert.True(moveType.Lnow >= 2.0F)
+        Finally
+            t.Stop()
+            m.单段ToolStripMenuItem.PerformClick()
+        End Try
+        TestStart.Run(0, prg)
+        Assert.Equal(40.0F, moveType.Dnow)
+        Assert.Contains("程序运行结束！", m.TextBox2.Text)
+    End Sub
+End Class
