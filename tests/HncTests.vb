@@ -1,0 +1,58 @@
+''' <summary>
+''' line_HncNew (controller 2, 华中世纪星) run through the main window and ClsRunPrg.
+''' </summary>
+Public Class HncTests
+
+    Private Shared Sub RunHnc(ByVal prg As String, Optional ByVal subFiles As Dictionary(Of String, String) = Nothing)
+        TestStart.Begin()
+        TestStart.Run(2, prg, subFiles)
+    End Sub
+
+    Private Shared Sub AssertEnd(ByVal d As Single, ByVal l As Single)
+        Assert.Equal(d, moveType.Dnow, 3)
+        Assert.Equal(l, moveType.Lnow, 3)
+        Assert.Contains("程序运行结束！", TestStart.Main.TextBox2.Text)
+        Assert.Empty(TestStart.Boxes)
+    End Sub
+
+    <Fact>
+    Public Sub ProgramWithCyclesArcsSubprogramAndG91EndsAtItsLastPoint()
+        Dim subs As New Dictionary(Of String, String)
+        subs("O1001") = "%1001" & vbCrLf & "G91 G01 X-1 F100" & vbCrLf & "M99"
+        RunHnc(String.Join(vbCrLf, {
+            "%1234", "T0101", "M03 S500", "G94 G00 X52 Z2",
+            "G71 U1 R1 P10 Q20 X0.4 Z0.1 F100",
+            "N10 G00 X20", "G01 Z-10 F80", "G03 X30 Z-15 R5", "G01 X40 Z-25", "N20 G01 X52",
+            "G00 X52 Z2",
+            "G71 U1 R1 P30 Q40 E0.4 Z0.1 F100",
+            "N30 G00 X30", "G01 Z-10", "G01 X20 Z-20", "G01 Z-30", "G01 X40 Z-40", "N40 G01 X52",
+            "G00 X52 Z2",
+            "G80 X48 Z-30 I-1 F100", "G81 X20 Z-1 F80", "G82 X47 Z-20 F2",
+            "G76 C2 R-3 E1.3 A60 X45.4 Z-20 K1.3 U0.1 V0.1 Q0.6 F2",
+            "M98 P1001 L2", "G91 G01 X-3 Z-2", "M30"}), subs)
+        AssertEnd(47, 0)
+    End Sub
+
+    ''' <summary>
+    ''' A true IF runs its branch and jumps from ELSE to ENDIF; a false one goes to the line after ELSE.
+    ''' </summary>
+    <Theory>
+    <InlineData(1, 40, 5)>
+    <InlineData(2, 30, 8)>
+    Public Sub IfRunsOneBranchAndElseSkipsToEndif(ByVal v As Integer, ByVal d As Single, ByVal l As Single)
+        RunHnc(String.Join(vbCrLf, {
+            "%0002", "G00 X52 Z10", "#1=" & v, "IF [#1 EQ 1]", "G00 X40 Z5", "ELSE", "G00 X30 Z8", "ENDIF", "M30"}))
+        AssertEnd(d, l)
+    End Sub
+
+    ''' <summary>
+    ''' ENDW goes back to WHILE, whose condition is tested again; a false one jumps past ENDW.
+    ''' </summary>
+    <Fact>
+    Public Sub EndwReturnsToWhileUntilItsConditionFails()
+        RunHnc(String.Join(vbCrLf, {
+            "%0003", "#1=0", "G00 X40 Z2", "WHILE [#1 LT 3]", "G91 G01 Z-2 F100", "#1=#1+1", "ENDW",
+            "G90 G00 X[#1*10]", "M30"}))
+        AssertEnd(30, -4)
+    End Sub
+End Class
