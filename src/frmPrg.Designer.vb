@@ -31,7 +31,7 @@ Partial Class frmPrg
         Me.TextBox1.Multiline = True
         Me.TextBox1.Name = "TextBox1"
         Me.TextBox1.ScrollBars = System.Windows.Forms.ScrollBars.Both
-        Me.TextBox1.Size = New System.Drawing.Size(370, 415)
+        Me.TextBox1.Size = New System.Drawing.Size(370, 205)
         Me.TextBox1.TabIndex = 0
         Me.TextBox1.WordWrap = False
         '
@@ -55,7 +55,9 @@ Partial Class frmPrg
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 12.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
-        Me.ClientSize = New System.Drawing.Size(380, 460)
+        Me.ClientSize = New System.Drawing.Size(380, 250)
+        Me.Location = New System.Drawing.Point(0, 745)
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.Manual
         Me.Controls.Add(Me.TextBox1)
         Me.Controls.Add(Me.Button1)
         Me.Controls.Add(Me.Button2)
