@@ -18,7 +18,7 @@ Public Class Gsk980Tests
 
     <Fact>
     Public Sub Gsk980MovesAndCyclesEndAtTheLastPoint()
-        TestStart.Run(0, Prg("G98 M03 S2000", "G00 X42 Z2", "G01 X38 F300", "G02 X42 Z-2 R2",
+        TestStart.Run(0, Prg("G98 M03 S2000", "G00 X42 Z2", "G01 X38 F300", "G02 X42 Z0 R2",
             "G00 Z2", "G90 X36 Z-10 F300", "G94 X20 Z0 F300",
             "G71 U2 R0.5 F300", "G71 P10 Q20 U0.2 W0.1", "N10 G00 X30", "G01 Z-10", "N20 X42", "G70 P10 Q20",
             "G73 U2 W0 R2 F300", "G73 P30 Q40 U0 W0", "N30 G00 X32", "N40 G01 Z-8", "G70 P30 Q40",
