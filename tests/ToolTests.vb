@@ -21,6 +21,7 @@ Public Class ToolTests
     End Sub
 
     Private Shared Sub BackToType0()
+        mT = "01"
         frmTool.strToolName = ""
         ClsTool.selTools(1) = "60度螺纹刀"
         ChooseType(0)
