@@ -14,4 +14,16 @@ Public Class LineParsingTests
         Assert.Equal(100.0F, lineAll.mF)
         Assert.False(lineAll.isSingle)
     End Sub
+
+    <Fact>
+    Public Sub M30EndsTheProgramAndTheBlockAndASingleWordIsSingle()
+        endPrg = False
+        Dim ln As New lineAll("M30 X5")
+        Assert.True(endPrg)
+        Assert.Equal("", lineAll.strX)
+        endPrg = False
+        ln = New lineAll("N10 G00")
+        Assert.True(lineAll.isSingle)
+        Assert.Equal("10", lineAll.strN)
+    End Sub
 End Class
