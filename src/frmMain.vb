@@ -26,6 +26,7 @@ Public Class frmMain
         If ClsBinFile.fileName <> "" Then ClsBinFile.writeFile_ModiTms()
 
         setNcType(My.Settings.ncType)
+        frmTLocatePD.beginData()
         makeTool()
         showBlankData()
         cmbZero.SelectedIndex = 0
