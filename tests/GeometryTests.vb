@@ -32,6 +32,17 @@ Public Class GeometryTests
         Assert.False(MdlVar.dataErr)
     End Sub
 
+    <Fact>
+    Public Sub CalCircleRadiusTooSmallShowsTheMessageAndSetsDataErr()
+        TestStart.Begin()
+        MdlVar.dataErr = False
+        TestStart.Boxes.Clear()
+        calC.calCircle(20, 20, 0, -10, 1, 2)
+        Assert.True(MdlVar.dataErr)
+        Assert.Contains(TestStart.Boxes, Function(b) b.Contains("圆弧半径太小"))
+        MdlVar.dataErr = False
+    End Sub
+
     Private Shared Function C(g As String, d As Single, l As Single, Optional r As Single = 0) As ClsG71_2010.G71Data
         Dim x As New ClsG71_2010.G71Data
         x.Gcd = g : x.Dn = d : x.Ln = l : x.Rn = r
@@ -44,7 +55,8 @@ Public Class GeometryTests
     ''' no point may lie below it (0.02 of slack in both axes).
     ''' </summary>
     Private Shared Function Rough(type As String, au As Boolean, d0 As Single, l0 As Single, data() As ClsG71_2010.G71Data, partD As Func(Of Single, Single)) As List(Of PointF)
-        Dim f = Elf2014.My.MyProject.Forms.frmMain
+        TestStart.Begin()
+        Dim f = TestStart.Main
         Dim oldTool As Object = f.clstool1
         Dim tr As New ToolTrace
         f.clstool1 = tr
