@@ -215,7 +215,7 @@ Public Class Line_Gsk928TEaNew
                 lineAll.mG_1 = "02"
             Case "03", "3"
                 lineAll.mG_1 = "03"
-            Case "32", "90", "92", "94"
+            Case "32", "33", "90", "92", "94"
                 lineAll.mG_1 = Gcode
             Case "98", "99"
                 lineAll.mG_98 = Gcode
@@ -251,6 +251,7 @@ Public Class Line_Gsk928TEaNew
         tmp = frmMain.offL_0 - frmMain.offL
         frmMain.txtLnow.Text = frmMain.txtLnow.Text - tmp
         frmMain.offL = frmMain.offL_0
+        frmMain.refL = frmMain.refL - tmp
         moveType.Lnow = moveType.Lnow - tmp
         moveType.Lnext = moveType.Lnext - tmp
     End Sub
