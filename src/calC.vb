@@ -5,7 +5,7 @@ Public Class calC
     ''' <summary>
     ''' 返回 (0) 圆心L，(1) 圆心半径（直径的一半），(2) 起点角，(3) 终点角。角度为弧度 0 到 2π，
     ''' 从 +L 向 +半径方向量起。dir 2 为 G02，3 为 G03（G03 向角度增大的方向转）。R 取小于半圆的那段圆弧。
-    ''' 半径小于弦长的一半时提示并置 MdlVar.dataErr。
+    ''' 半径小于弦长的一半时提示，置 MdlVar.dataErr 并中止程序（frmMain.ext）。
     ''' </summary>
     Public Shared Function calCircle(ByVal Dfrom As Single, ByVal Dto As Single, ByVal Lfrom As Single, ByVal Lto As Single, ByVal R As Single, ByVal dir As Short) As Single()
         Dim arrR(3) As Single
@@ -18,6 +18,7 @@ Public Class calC
         If R < c / 2 - 0.001 Then
             MsgBox("圆弧半径太小，半径R" & R & "小于弦长的一半" & Format(c / 2, "0.###") & "！", , "数控车模拟精灵提示：")
             MdlVar.dataErr = True
+            frmMain.ext()
             Return arrR
         End If
         h = R * R - c * c / 4

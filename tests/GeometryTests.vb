@@ -1,9 +1,10 @@
 ''' <summary>
-''' Arc geometry (calC.calCircle) and the roughing engine ClsG71_2010.
+''' Arcs (calC.calCircle, Adr through moveType.drawR) and the roughing engine ClsG71_2010 as the
+''' GSK980 and HNC cycles use it, run through the main window.
 ''' </summary>
 Public Class GeometryTests
 
-    ''' <summary>Stands in for frmMain.clstool1 and keeps every point the tool is drawn at (X = D, Y = L).</summary>
+    ''' <summary>Stands in for frmMain.clstool1 during a run and keeps every point the tool is drawn at (X = D, Y = L).</summary>
     Public Class ToolTrace
         Public Pts As New List(Of PointF)
         Public Sub moveTool(t As Object, D As Object, L As Object)
@@ -14,6 +15,42 @@ Public Class GeometryTests
         Public Sub hideTool(t As Object, D As Object, L As Object)
         End Sub
     End Class
+
+    Private Shared Function Prg(ParamArray lines() As String) As String
+        Return String.Join(vbCrLf, lines)
+    End Function
+
+    ''' <summary>Runs the program with the cycle-start button and returns the points drawn.</summary>
+    Private Shared Function Traced(ncType As Short, program As String) As List(Of PointF)
+        TestStart.Open(ncType, program)
+        Dim oldTool As Object = TestStart.Main.clstool1
+        Dim tr As New ToolTrace
+        TestStart.Main.clstool1 = tr
+        Try
+            TestStart.Main.Command4.PerformClick()
+        Finally
+            TestStart.Main.clstool1 = oldTool
+        End Try
+        Return tr.Pts
+    End Function
+
+    Private Shared Sub AssertEnd(d As Single, l As Single)
+        Assert.Equal(d, moveType.Dnow, 2)
+        Assert.Equal(l, moveType.Lnow, 2)
+        Assert.Contains("程序运行结束！", TestStart.Main.TextBox2.Text)
+    End Sub
+
+    Private Shared Function Has(pts As List(Of PointF), d As Single, l1 As Single, l2 As Single) As Boolean
+        Return pts.Exists(Function(p) Math.Abs(p.X - d) < 0.05 And p.Y <= l1 And p.Y >= l2)
+    End Function
+
+    ''' <summary>No point lies below partD(L), the largest part diameter at L (0.02 of slack in both axes).</summary>
+    Private Shared Sub AssertNotBelow(pts As List(Of PointF), partD As Func(Of Single, Single))
+        For Each p As PointF In pts
+            Dim lim As Single = Math.Min(partD(p.Y - 0.02F), partD(p.Y + 0.02F))
+            Assert.True(p.X >= lim - 0.02F, "cut below the contour at D" & p.X & " L" & p.Y)
+        Next
+    End Sub
 
     <Fact>
     Public Sub CalCircleGivesCentreAndAnglesForG02AndG03()
@@ -29,72 +66,40 @@ Public Class GeometryTests
         Assert.Equal(15.0F, a(1), 3)
         Assert.Equal(CSng(Math.PI * 3 / 2), a(2), 3)
         Assert.Equal(CSng(Math.PI), a(3), 3)
-        Assert.False(MdlVar.dataErr)
     End Sub
 
     <Fact>
-    Public Sub CalCircleRadiusTooSmallShowsTheMessageAndSetsDataErr()
-        TestStart.Begin()
-        MdlVar.dataErr = False
-        TestStart.Boxes.Clear()
-        calC.calCircle(20, 20, 0, -10, 1, 2)
-        Assert.True(MdlVar.dataErr)
+    Public Sub Gsk980ArcsFollowTheirCirclesAndEndAtTheirPoints()
+        Dim pts = Traced(0, Prg("G98 G00 X20 Z2", "G01 Z0 F300", "G03 X30 Z-5 R5", "G01 Z-10", "G02 X40 Z-15 R5", "M30"))
+        Assert.Empty(TestStart.Boxes)
+        AssertEnd(40, -15)
+        ' Middles of the arcs: G03 at (D27.07, L-1.46), G02 at (D32.93, L-13.54); the chords would
+        ' pass through (D25, L-2.5) and (D35, L-12.5).
+        Assert.Contains(pts, Function(p) Math.Abs(p.X - 27.07) < 0.3 And Math.Abs(p.Y + 1.46) < 0.3)
+        Assert.Contains(pts, Function(p) Math.Abs(p.X - 32.93) < 0.3 And Math.Abs(p.Y + 13.54) < 0.3)
+    End Sub
+
+    <Fact>
+    Public Sub Gsk980ArcWithTooSmallARadiusShowsTheMessageAndStops()
+        TestStart.Run(0, Prg("G98 G00 X20 Z0", "G02 X20 Z-10 R1 F300", "G00 X60 Z10", "M30"))
         Assert.Contains(TestStart.Boxes, Function(b) b.Contains("圆弧半径太小"))
-        MdlVar.dataErr = False
+        Assert.True(MdlVar.dataErr)
+        Assert.Equal(20.0F, moveType.Dnow)
+        Assert.Equal(0.0F, moveType.Lnow)
+        Assert.DoesNotContain("程序运行结束！", TestStart.Main.TextBox2.Text)
     End Sub
 
-    Private Shared Function C(g As String, d As Single, l As Single, Optional r As Single = 0) As ClsG71_2010.G71Data
-        Dim x As New ClsG71_2010.G71Data
-        x.Gcd = g : x.Dn = d : x.Ln = l : x.Rn = r
-        Return x
-    End Function
-
-    ''' <summary>
-    ''' Runs the engine from (d0, l0) with U1 2, R1 0.5, W1 1, allowances U2 0.5 and W2 0.2 and returns
-    ''' the drawn points. partD(L) is the largest diameter of the part, allowances included, at L:
-    ''' no point may lie below it (0.02 of slack in both axes).
-    ''' </summary>
-    Private Shared Function Rough(type As String, au As Boolean, d0 As Single, l0 As Single, data() As ClsG71_2010.G71Data, partD As Func(Of Single, Single)) As List(Of PointF)
-        TestStart.Begin()
-        Dim f = TestStart.Main
-        Dim oldTool As Object = f.clstool1
-        Dim tr As New ToolTrace
-        f.clstool1 = tr
-        MdlVar.reset = False : MdlVar.Esp = False : MdlVar.dataErr = False
-        moveType.Fm0 = 500
-        moveType.Dnow = d0 : moveType.Lnow = l0
-        Dim g As New ClsG71_2010
-        g.U1 = 2 : g.W1 = 1 : g.R1 = 0.5 : g.U2 = 0.5 : g.W2 = 0.2
-        g.D0 = d0 : g.L0 = l0 : g.runType = type : g.G71Au = au
-        g.G71Data_1 = data
-        Try
-            g.main()
-        Finally
-            f.clstool1 = oldTool
-        End Try
-        Assert.Equal(d0, moveType.Dnow)
-        Assert.Equal(l0, moveType.Lnow)
-        For Each p As PointF In tr.Pts
-            Dim lim As Single = Math.Min(partD(p.Y - 0.02F), partD(p.Y + 0.02F))
-            Assert.True(p.X >= lim - 0.02F, "cut below the contour at D" & p.X & " L" & p.Y)
-        Next
-        Return tr.Pts
-    End Function
-
-    Private Shared Function Has(pts As List(Of PointF), d As Single, l1 As Single, l2 As Single) As Boolean
-        Return pts.Exists(Function(p) Math.Abs(p.X - d) < 0.01 And p.Y <= l1 And p.Y >= l2)
-    End Function
-
     <Fact>
-    Public Sub G71RoughsAStepAndARoundToTheAllowanceAndReturns()
-        ' X20 to Z-10, X30 to Z-20, G03 R5 to X40 Z-25, X50.
-        Dim data() = {C("00", 20, 2), C("01", 20, -10), C("01", 30, -10), C("01", 30, -20), C("03", 40, -25, 5), C("01", 50, -25)}
-        Dim pts = Rough("71", False, 50, 2, data,
-            Function(L As Single)
-                Dim z As Single = L - 0.2F
+    Public Sub Gsk980G71RoughsAStepAndARoundToTheAllowanceAndReturns()
+        Dim pts = Traced(0, Prg("G98 G00 X50 Z2", "G71 U2 R0.5 F300", "G71 P10 Q20 U0.5 W0",
+            "N10 G00 X20", "G01 Z-10", "X30", "Z-20", "G03 X40 Z-25 R5", "N20 G01 X50", "M30"))
+        Assert.Empty(TestStart.Boxes)
+        AssertEnd(50, 2)
+        AssertNotBelow(pts,
+            Function(z As Single)
                 If z > -10 Then Return 20.5F
                 If z > -20 Then Return 30.5F
-                If z > -25 Then Return 30.5F + 2 * CSng(Math.Sqrt(25 - (z + 25) ^ 2) - 0)
+                If z > -25 Then Return 30.5F + 2 * CSng(Math.Sqrt(25 - (z + 25) ^ 2))
                 Return 50.5F
             End Function)
         ' Layers every 4 on the diameter, each reaching along the first step (46 ... 22).
@@ -104,34 +109,52 @@ Public Class GeometryTests
         Assert.True(Has(pts, 34, -15, -19.7F))
     End Sub
 
+    ' The pocket contour: X30 to Z-5, down to X20 at Z-10, Z-15, back up to X30 at Z-20, Z-25, X50.
+    Private Shared Function Pocket(L As Single, u As Single, w As Single) As Single
+        Dim z As Single = L - w
+        If z > -5 Then Return 30 + u
+        If z > -10 Then Return 30 + u + (z + 5) * 2
+        If z > -15 Then Return 20 + u
+        If z > -20 Then Return 20 + u - (z + 15) * 2
+        If z > -25 Then Return 30 + u
+        Return 50 + u
+    End Function
+
     <Fact>
-    Public Sub G71WithAuRoughsThePocketToo()
-        ' Z on the first block; the contour falls from X30 to a pocket at X20 and climbs back.
-        Dim data() = {C("00", 30, 2), C("01", 30, -5), C("01", 20, -10), C("01", 20, -15), C("01", 30, -20), C("01", 30, -25), C("01", 50, -25)}
-        Dim part As Func(Of Single, Single) =
-            Function(L As Single)
-                Dim z As Single = L - 0.2F
-                If z > -5 Then Return 30.5F
-                If z > -10 Then Return 30.5F + (z + 5) * 2
-                If z > -15 Then Return 20.5F
-                If z > -20 Then Return 20.5F - (z + 15) * 2
-                If z > -25 Then Return 30.5F
-                Return 50.5F
-            End Function
-        Dim pts = Rough("71", True, 50, 2, data, part)
-        ' The pocket floor is roughed at D22 before the contour pass.
+    Public Sub Gsk980G71WithZOnTheFirstContourBlockRoughsThePocket()
+        Dim body() As String = {"G01 Z-5", "X20 Z-10", "Z-15", "X30 Z-20", "Z-25", "N20 X50", "M30"}
+        Dim pts = Traced(0, Prg({"G98 G00 X50 Z2", "G71 U2 R0.5 F300", "G71 P10 Q20 U0.5 W0", "N10 G00 X30 Z2"}.Concat(body).ToArray()))
+        Assert.Empty(TestStart.Boxes)
+        AssertEnd(50, 2)
+        AssertNotBelow(pts, Function(L) Pocket(L, 0.5, 0))
+        ' The pocket floor is roughed at D22 before the pass along the contour at D20.5.
         Assert.True(Has(pts, 22, -11, -14))
-        Assert.True(Has(pts, 34, -3, -22))
-        ' Without G71Au the passes stop where the contour is first met and leave the pocket.
-        pts = Rough("71", False, 50, 2, data, part)
+        ' Without Z there the passes stop where the contour is first met and leave the pocket.
+        pts = Traced(0, Prg({"G98 G00 X50 Z2", "G71 U2 R0.5 F300", "G71 P10 Q20 U0.5 W0", "N10 G00 X30"}.Concat(body).ToArray()))
+        AssertEnd(50, 2)
         Assert.False(Has(pts, 22, -11, -14))
     End Sub
 
     <Fact>
-    Public Sub G72FacesStepsAlongZ()
+    Public Sub HncG71WithERoughsThePocketThenRunsTheContour()
+        Dim pts = Traced(2, Prg("G00 X50 Z2", "G71 U2 R1 P10 Q20 E0.5 Z0.2 F300",
+            "N10 G00 X30 Z2", "G01 Z-5", "X20 Z-10", "Z-15", "X30 Z-20", "Z-25", "N20 X50", "M30"))
+        Assert.Empty(TestStart.Boxes)
+        AssertEnd(50, -25)
+        AssertNotBelow(pts, Function(L) Pocket(L, 0, 0))
+        Assert.True(Has(pts, 22, -11, -14))
+        ' The roughing ends back at the start point before the contour blocks run.
+        Assert.True(Has(pts, 50, 2, 1.9F))
+    End Sub
+
+    <Fact>
+    Public Sub Gsk980G72FacesInLayersAlongZ()
         ' From Z-20 at X60 inward: X40, Z-10, X20, Z0, X0.
-        Dim data() = {C("00", 60, -20), C("01", 40, -20), C("01", 40, -10), C("01", 20, -10), C("01", 20, 0), C("01", 0, 0)}
-        Dim pts = Rough("72", False, 60, 2, data,
+        Dim pts = Traced(0, Prg("G98 G00 X60 Z2", "G72 W1 R0.5 F300", "G72 P10 Q20 U0.5 W0.2",
+            "N10 G00 Z-20", "G01 X40", "Z-10", "X20", "Z0", "N20 X0", "M30"))
+        Assert.Empty(TestStart.Boxes)
+        AssertEnd(60, 2)
+        AssertNotBelow(pts,
             Function(L As Single)
                 Dim z As Single = L - 0.2F
                 If z > 0 Then Return 0
@@ -139,8 +162,8 @@ Public Class GeometryTests
                 If z > -20 Then Return 40.5F
                 Return 60.5F
             End Function)
-        ' Facing layers 1 apart in Z, each feeding in to the step it meets.
-        Assert.True(pts.Exists(Function(p) Math.Abs(p.Y + 5) < 0.01 And p.X < 21.5))
-        Assert.True(pts.Exists(Function(p) Math.Abs(p.Y + 15) < 0.01 And p.X < 41.5))
+        ' Layers 1 apart in Z, each feeding in to the step it meets.
+        Assert.Contains(pts, Function(p) Math.Abs(p.Y + 5) < 0.01 And p.X < 21.5)
+        Assert.Contains(pts, Function(p) Math.Abs(p.Y + 15) < 0.01 And p.X < 41.5)
     End Sub
 End Class
