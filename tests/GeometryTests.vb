@@ -44,11 +44,19 @@ Public Class GeometryTests
         Return pts.Exists(Function(p) Math.Abs(p.X - d) < 0.05 And p.Y <= l1 And p.Y >= l2)
     End Function
 
-    ''' <summary>No point lies below partD(L), the largest part diameter at L (0.02 of slack in both axes).</summary>
-    Private Shared Sub AssertNotBelow(pts As List(Of PointF), partD As Func(Of Single, Single))
+    ''' <summary>
+    ''' No point lies below partD(L), the largest part diameter at L (0.02 of slack in both axes); for
+    ''' a bore (inside) no point lies above it, the smallest bore diameter at L.
+    ''' </summary>
+    Private Shared Sub AssertNotBelow(pts As List(Of PointF), partD As Func(Of Single, Single), Optional inside As Boolean = False)
         For Each p As PointF In pts
-            Dim lim As Single = Math.Min(partD(p.Y - 0.02F), partD(p.Y + 0.02F))
-            Assert.True(p.X >= lim - 0.02F, "cut below the contour at D" & p.X & " L" & p.Y)
+            If inside Then
+                Dim lim As Single = Math.Max(partD(p.Y - 0.02F), partD(p.Y + 0.02F))
+                Assert.True(p.X <= lim + 0.02F, "cut beyond the bore at D" & p.X & " L" & p.Y)
+            Else
+                Dim lim As Single = Math.Min(partD(p.Y - 0.02F), partD(p.Y + 0.02F))
+                Assert.True(p.X >= lim - 0.02F, "cut below the contour at D" & p.X & " L" & p.Y)
+            End If
         Next
     End Sub
 
@@ -107,6 +115,53 @@ Public Class GeometryTests
             Assert.True(Has(pts, d, -5, -9.7F), "no pass at D" & d)
         Next
         Assert.True(Has(pts, 34, -15, -19.7F))
+    End Sub
+
+    <Fact>
+    Public Sub Gsk980G71InABoreStepsOutward()
+        ' Bore X30 to Z-10, X20 to Z-20, from a start inside at X10; U-0.4 leaves 0.2 a side.
+        Dim pts = Traced(0, Prg("G98 G00 X10 Z2", "G71 U1 R0.5 F300", "G71 P10 Q20 U-0.4 W0",
+            "N10 G00 X30", "G01 Z-10", "X20", "Z-20", "N20 X10", "M30"))
+        Assert.Empty(TestStart.Boxes)
+        AssertEnd(10, 2)
+        AssertNotBelow(pts,
+            Function(z As Single)
+                If z > 2 Then Return 1000
+                If z > -10 Then Return 29.6F
+                If z > -20 Then Return 19.6F
+                Return 9.6F
+            End Function, True)
+        ' Layers every 2 on the diameter: 12 ... 18 reach Z-20, 20 ... 28 the shoulder at Z-10.
+        Assert.True(Has(pts, 18, -15, -19.9F))
+        Assert.True(Has(pts, 28, -5, -9.9F))
+    End Sub
+
+    <Fact>
+    Public Sub PauseHoldsTheToolUntilResumed()
+        TestStart.Open(0, Prg("G98 G00 X50 Z2", "G01 Z-30 F10", "M30"))
+        TestStart.Main.sp2.PerformClick()
+        Dim held As New List(Of Single)
+        Dim n As Integer
+        Dim t As New Timer With {.Interval = 100}
+        AddHandler t.Tick,
+            Sub()
+                n += 1
+                If n = 1 Then TestStart.Main.暂停ToolStripMenuItem.PerformClick()
+                If n = 2 Or n = 5 Then held.Add(CSng(TestStart.Main.txtLnow.Text))
+                If n = 5 Then TestStart.Main.暂停ToolStripMenuItem.PerformClick() : t.Stop()
+            End Sub
+        t.Start()
+        Try
+            TestStart.Main.Command4.PerformClick()
+        Finally
+            t.Stop()
+            TestStart.Main.sp3.PerformClick()
+        End Try
+        Assert.Equal(2, held.Count)
+        Assert.Equal(held(0), held(1))
+        ' Held on the way from the reference point (Z50) to Z-30.
+        Assert.InRange(held(0), -29.0F, 49.0F)
+        AssertEnd(50, -30)
     End Sub
 
     ' The pocket contour: X30 to Z-5, down to X20 at Z-10, Z-15, back up to X30 at Z-20, Z-25, X50.
