@@ -124,7 +124,7 @@ Public Class ClsG71_980TDb
     End Sub
 
     Public Overridable Sub RunG71_2010()
-        clsG71_2010_1.U1 = U1 : clsG71_2010_1.U2 = U2 : clsG71_2010_1.R1 = R1
+        clsG71_2010_1.U1 = U1 : clsG71_2010_1.U2 = U2 : clsG71_2010_1.W2 = W2 : clsG71_2010_1.R1 = R1
         clsG71_2010_1.D0 = D0 : clsG71_2010_1.L0 = L0
         clsG71_2010_1.runType = "71"
         clsG71_2010_1.main()

@@ -99,12 +99,13 @@ Public Class GeometryTests
 
     <Fact>
     Public Sub Gsk980G71RoughsAStepAndARoundToTheAllowanceAndReturns()
-        Dim pts = Traced(0, Prg("G98 G00 X50 Z2", "G71 U2 R0.5 F300", "G71 P10 Q20 U0.5 W0",
+        Dim pts = Traced(0, Prg("G98 G00 X50 Z2", "G71 U2 R0.5 F300", "G71 P10 Q20 U0.5 W0.2",
             "N10 G00 X20", "G01 Z-10", "X30", "Z-20", "G03 X40 Z-25 R5", "N20 G01 X50", "M30"))
         Assert.Empty(TestStart.Boxes)
         AssertEnd(50, 2)
         AssertNotBelow(pts,
-            Function(z As Single)
+            Function(L As Single)
+                Dim z As Single = L - 0.2F
                 If z > -10 Then Return 20.5F
                 If z > -20 Then Return 30.5F
                 If z > -25 Then Return 30.5F + 2 * CSng(Math.Sqrt(25 - (z + 25) ^ 2))
