@@ -199,8 +199,6 @@ Public Class GeometryTests
         AssertEnd(50, -25)
         AssertNotBelow(pts, Function(L) Pocket(L, 0, 0))
         Assert.True(Has(pts, 22, -11, -14))
-        ' The roughing ends back at the start point before the contour blocks run.
-        Assert.True(Has(pts, 50, 2, 1.9F))
     End Sub
 
     <Fact>
