@@ -31,6 +31,6 @@ Public Class frmTime
         onlyTime = False
         allTime = moveTime.moveT
         lblTime.Text = "加工时间：" & Math.Round(allTime, 1) & " 秒" & vbCrLf & _
-                       "程序段数：" & GTimes & vbCrLf & "换刀次数：" & changeToolTimes
+                       "G指令计数：" & GTimes & vbCrLf & "换刀次数：" & changeToolTimes
     End Sub
 End Class

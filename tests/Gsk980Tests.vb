@@ -1,5 +1,3 @@
-Imports System.Collections.Generic
-
 ''' <summary>
 ''' Line_GSK980New (GSK980TDb, and the Fanuc 0i class built on it): programs run through the main
 ''' window, each ending at its last programmed point.

@@ -10,25 +10,36 @@ Public Class ProjectTests
     End Sub
 
     <Fact>
-    Public Sub SavedTwiceProjectOpensWithItsBlankControllerToolsAndProgram()
+    Public Sub SavedTwiceProjectOpensWithItsBlankControllerTurretAndProgram()
         Dim prg As String = TestStart.Open(2, "G00 X30 Z2" & vbCrLf & "M30")
-        setBlank("60", "120", 2)
-        Dim prj As String = IO.Path.ChangeExtension(prg, ".prj")
-        ClsPrj.prjName = prj
-        ClsPrj.readData()
-        ClsPrj.saveFile()
-        ClsPrj.saveFile()
+        Try
+            TestStart.ChooseType(1)
+            Global.Elf2014.My.MyProject.Forms.frmTool.Button1.PerformClick()
+            frmTLocate.TLocate(2) = New Point(7, 9)
+            setBlank("60", "120", 2)
+            Dim prj As String = IO.Path.ChangeExtension(prg, ".prj")
+            ClsPrj.prjName = prj
+            ClsPrj.readData()
+            ClsPrj.saveFile()
+            ClsPrj.saveFile()
 
-        TestStart.Open(0, "G00 X10 Z1")
-        setBlank("40", "80", 0)
-        TestStart.Main.openProject(prj)
-        Assert.Equal(60.0F, TestStart.Main.bDn)
-        Assert.Equal(120.0F, TestStart.Main.bLn)
-        Assert.Equal(118.0F, TestStart.Main.offL)
-        Assert.Equal(2S, Global.Elf2014.My.Settings.ncType)
-        Assert.Equal("#", myCal_2010.vMark)
-        Assert.Equal(CInt(ClsPrj.Tmax), ClsPrj.tName.Length)
-        Assert.Equal(prg, TestStart.Main.frmPrg1.prgFileName)
+            TestStart.BackToType0()
+            frmTLocate.TLocate(2) = New Point(0, 0)
+            TestStart.Open(0, "G00 X10 Z1")
+            setBlank("40", "80", 0)
+            TestStart.Main.openProject(prj)
+            Assert.Equal(60.0F, TestStart.Main.bDn)
+            Assert.Equal(120.0F, TestStart.Main.bLn)
+            Assert.Equal(118.0F, TestStart.Main.offL)
+            Assert.Equal(2S, Global.Elf2014.My.Settings.ncType)
+            Assert.Equal("#", myCal_2010.vMark)
+            Assert.Equal(1S, frmToolsType.toolsType)
+            Assert.Equal(4, ClsPrj.tName.Length)
+            Assert.Equal(New Point(7, 9), frmTLocate.TLocate(2))
+            Assert.Equal(prg, TestStart.Main.frmPrg1.prgFileName)
+        Finally
+            TestStart.BackToType0()
+        End Try
     End Sub
 
     <Fact>

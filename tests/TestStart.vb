@@ -1,6 +1,3 @@
-Imports System.Collections.Generic
-Imports System.Reflection
-
 ''' <summary>
 ''' Starts the program as a user would (frmMain's Load: the trial check, the use count, the tool and
 ''' the blank) and runs part programs through the main window's own commands. Message boxes are
@@ -85,4 +82,21 @@ Public Module TestStart
         Boxes.Clear()
         Return file
     End Function
+
+    ''' <summary>frmToolsType: choose a layout, then 选择刀具 (shows the picker and builds clstool1).</summary>
+    Public Sub ChooseType(ByVal rb As Integer)
+        Dim f = Global.Elf2014.My.MyProject.Forms.frmToolsType
+        f.Show()
+        CType(IIf(rb = 0, f.RadioButton1, IIf(rb = 1, f.RadioButton2, f.RadioButton3)), RadioButton).PerformClick()
+        f.Button1.PerformClick()
+    End Sub
+
+    ''' <summary>Back to 只显示当前刀具 with the built-in tools and tool 01.</summary>
+    Public Sub BackToType0()
+        mT = "01"
+        frmTool.strToolName = ""
+        ClsTool.selTools(1) = "60度螺纹刀"
+        ChooseType(0)
+        Global.Elf2014.My.MyProject.Forms.frmTool.Button1.PerformClick()
+    End Sub
 End Module

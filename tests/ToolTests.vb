@@ -1,5 +1,3 @@
-Imports Elf2014.moveType
-
 ''' <summary>
 ''' Tool layouts as a user sets them up (frmToolsType, the pickers frmTool / frmTool_B, the layout
 ''' windows frmTLocate / frmTLocatePD) and the tool-change offset rules (ClsTool_a.rovTool,
@@ -12,22 +10,6 @@ Public Class ToolTests
         End Get
     End Property
 
-    ''' <summary>frmToolsType: choose a layout, then 选择刀具 (shows the picker and builds clstool1).</summary>
-    Private Shared Sub ChooseType(ByVal rb As Integer)
-        Dim f = Forms.frmToolsType
-        f.Show()
-        CType(IIf(rb = 0, f.RadioButton1, IIf(rb = 1, f.RadioButton2, f.RadioButton3)), RadioButton).PerformClick()
-        f.Button1.PerformClick()
-    End Sub
-
-    Private Shared Sub BackToType0()
-        mT = "01"
-        frmTool.strToolName = ""
-        ClsTool.selTools(1) = "60度螺纹刀"
-        ChooseType(0)
-        Forms.frmTool.Button1.PerformClick()
-    End Sub
-
     Private Shared Function ToolFile(ByVal lines As String) As String
         Dim fn As String = IO.Path.Combine(IO.Path.GetTempPath(), "elftool" & Guid.NewGuid().ToString("N") & ".txt")
         IO.File.WriteAllText(fn, lines.Replace(" | ", vbCrLf))
@@ -38,7 +20,7 @@ Public Class ToolTests
     Public Sub CurrentToolOnlyDrawsTheUserToolAtT0202()
         TestStart.Begin()
         Try
-            ChooseType(0)
+            TestStart.ChooseType(0)
             Dim p = Forms.frmTool
             Assert.Equal("90度内孔刀", p.Label4.Text)
             p.ComboBox2.SelectedItem = "用户自定义刀"
@@ -55,7 +37,7 @@ Public Class ToolTests
             Dim c = bmp.GetPixel((Lnow + m.offL) * m.per + 80, (Dnow / 2 + m.offHD) * m.per + 70)
             Assert.Equal(Color.Red.ToArgb(), c.ToArgb())
         Finally
-            BackToType0()
+            TestStart.BackToType0()
         End Try
     End Sub
 
@@ -63,7 +45,7 @@ Public Class ToolTests
     Public Sub AMissingToolFileGivesTheMessage()
         TestStart.Begin()
         Try
-            ChooseType(0)
+            TestStart.ChooseType(0)
             TestStart.Boxes.Clear()
             Forms.frmTool.ComboBox1.SelectedItem = "用户自定义刀"
             Forms.frmTool.TextBox1.Text = "/nonexistent/elf_tool.txt"
@@ -71,7 +53,7 @@ Public Class ToolTests
             Assert.Contains(TestStart.Boxes, Function(s) s.Contains("不存在"))
         Finally
             ClsTool.selTools(0) = "90度外园刀"
-            BackToType0()
+            TestStart.BackToType0()
         End Try
     End Sub
 
@@ -79,7 +61,7 @@ Public Class ToolTests
     Public Sub TurretTurnsToT0303AndShiftsByTheStationOffsets()
         TestStart.Begin()
         Try
-            ChooseType(1)
+            TestStart.ChooseType(1)
             Dim p = Forms.frmTool
             Assert.Equal("30度外螺纹刀", p.Label4.Text)
             p.ComboBox3.SelectedItem = "90度内孔刀"
@@ -96,7 +78,7 @@ Public Class ToolTests
             Assert.Equal(60.0F - 2 * (25 - 15), Dnow)
             Assert.Equal(10.0F - (-10 - 5), Lnow)
         Finally
-            BackToType0()
+            TestStart.BackToType0()
         End Try
     End Sub
 
@@ -104,7 +86,7 @@ Public Class ToolTests
     Public Sub GangToolsMoveToTheSecondToolsOffsetAtT0202()
         TestStart.Begin()
         Try
-            ChooseType(2)
+            TestStart.ChooseType(2)
             Dim p = Forms.frmTool_B
             p.NumericUpDown1.Value = 3
             p.ComboBox2.SelectedItem = "钻头"
@@ -125,7 +107,7 @@ Public Class ToolTests
             Assert.Equal(60.0F - 2 * (150 - 50), Dnow)
             Assert.Equal(10.0F - (10 - 0), Lnow)
         Finally
-            BackToType0()
+            TestStart.BackToType0()
         End Try
     End Sub
 
