@@ -26,9 +26,9 @@ Public Class ClsFmtAll
 
     End Sub
     Public Function doSpace(ByRef fstr As String) As String
-        Dim letr As String = "", letrIn As Boolean, i As Int16
+        Dim letr As String = "", letrIn As Boolean, i As Integer
         ' Collapses each run of spaces into one. letrIn records that the previous character was a
-        ' space. The Int16 counter overflows on text longer than 32,767 characters.
+        ' space.
         For i = 0 To fstr.Length - 1
             If fstr(i) <> " " Then
                 letr = letr & fstr(i)

@@ -29,6 +29,9 @@ Public Class FormatTests
         Dim f As New ClsFmt980(Prg("G1X2Z3", "M5", "%", "G0X#1Z[#2+1];", "(G1X2)"))
         Assert.Equal(Prg("G1 X2 Z3", "M5", "%", "G0 X#1 Z[#2+1] ;", "(G1X2)"), f.main())
         Assert.False(f.checkErr)
+        ' Every opened program passes here: one of over 32767 characters must not overflow.
+        Dim longPrg As String = String.Join(vbCrLf, Enumerable.Repeat("G1X20Z-5F0.1", 3000))
+        Assert.Equal(String.Join(vbCrLf, Enumerable.Repeat("G1 X20 Z-5 F0.1", 3000)), New ClsFmt980(longPrg).main())
     End Sub
 
     <Fact>
