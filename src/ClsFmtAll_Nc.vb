@@ -138,4 +138,11 @@ Public Class ClsFmtSms
         mathStr = "+ - * / ="
         vMark = "R"
     End Sub
+    ''' <summary>
+    ''' 标号（NAME:）不是地址字，检查前去掉。
+    ''' </summary>
+    Public Overrides Sub CheckPrg(ByRef fstr As String)
+        Dim s As String = Text.RegularExpressions.Regex.Replace(fstr, "(?m)^[A-Za-z_]\w*: ?", "")
+        MyBase.CheckPrg(s)
+    End Sub
 End Class

@@ -37,16 +37,18 @@ Public Class FormatTests
     <Fact>
     Public Sub MacroWordsAreSpacedAndSignsJoinedForEachController()
         ' Both words of WHILE .. DO and IF .. GOTO are spaced; IF inside ENDIF and LE inside WHILE
-        ' are left alone; Siemens and GSK928TEa compare with signs.
+        ' are left alone; Siemens and GSK928TEa compare with signs. A Siemens label is no error.
         TestStart.Begin()
+        TestStart.Boxes.Clear()
         Assert.Equal(Prg("WHILE [#1 LT 10] DO 1", "#3=#3+1", "IF [#1 GT #2] THEN #3=5"),
             New ClsFmtFanuc(Prg("WHILE[#1LT10]DO1", "#3 = #3 + 1", "IF[#1GT#2]THEN#3=5")).main())
         Assert.Equal(Prg("IF [#1 EQ 1]", "ELSE", "ENDIF", "N10 WHILE [#1 LE 5]", "ENDW"),
             New ClsFmtHnc(Prg("IF[#1EQ1]", "ELSE", "ENDIF", "N10 WHILE [#1 LE 5]", "ENDW")).main())
-        Assert.Equal(Prg("IF R1 >= 10 GOTOB MA1", "R1=R1+1", "G1 X20 Z-5"),
-            New ClsFmtSms(Prg("IF R1>=10 GOTOB MA1", "R1 = R1 + 1", "G1X20Z-5")).main())
+        Assert.Equal(Prg("MA1:", "IF R1 >= 10 GOTOB MA1", "R1=R1+1", "G1 X20 Z-5"),
+            New ClsFmtSms(Prg("MA1:", "IF R1>=10 GOTOB MA1", "R1 = R1 + 1", "G1X20Z-5")).main())
         Assert.Equal(Prg("if (r1 > 5) then P20", "r2=r1+1000"),
             New ClsFmt928TEa(Prg("if (r1>5) then P20", "r2=r1+1000")).main())
+        Assert.Empty(TestStart.Boxes)
     End Sub
 
     <Fact>
