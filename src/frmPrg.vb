@@ -32,7 +32,7 @@ Public Class frmPrg
             If dlg.ShowDialog() <> DialogResult.OK Then Exit Sub
             prgFileName = dlg.FileName
         End If
-        My.Computer.FileSystem.WriteAllText(prgFileName, Join(TextBox1.Lines, vbCrLf), False)
+        My.Computer.FileSystem.WriteAllText(prgFileName, Join(TextBox1.Lines, vbCrLf), False, New System.Text.UTF8Encoding(False))
         Me.Text = "程序：" & prgFileName
     End Sub
 

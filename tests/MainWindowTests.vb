@@ -18,8 +18,9 @@ Public Class MainWindowTests
     End Sub
 
     ''' <summary>
-    ''' Single-block mode waits after each block for the cycle-start button; a reset while it waits
-    ''' ends the run, and the next run starts clean.
+    ''' Single-block mode waits after each block for the cycle-start button; a reset or an
+    ''' emergency stop while it waits ends the run; after an emergency stop nothing runs until
+    ''' 《恢复》, and the next run starts clean.
     ''' </summary>
     <Fact>
     Public Sub SingleBlockWaitsForCycleStartAndResetStopsTheRun()
@@ -42,6 +43,13 @@ Public Class MainWindowTests
             TestStart.Run(0, prg)
             Assert.Contains("系统复位！", m.TextBox2.Text)
             Assert.True(moveType.Lnow >= 2.0F)
+
+            press = m.Command2
+            TestStart.Run(0, prg)
+            Assert.Contains("程序紧急停止！", m.TextBox2.Text)
+            t.Stop()
+            m.Command4.PerformClick()
+            Assert.Contains("急停状态，请点击《恢复》《刀具回参考点》。", TestStart.Boxes)
         Finally
             t.Stop()
             m.单段ToolStripMenuItem.PerformClick()
