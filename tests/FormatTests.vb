@@ -4,17 +4,13 @@
 ''' </summary>
 Public Class FormatTests
 
-    Private Shared Function Prg(ParamArray lines() As String) As String
-        Return String.Join(vbCrLf, lines)
-    End Function
-
     <Fact>
     Public Sub OpenedProgramComesBackSpacedAndRunsAsSaved()
         ' Unspaced, the WHILE, IF and move blocks would not run: the run ends at X60 Z10 only if the
         ' loop made three passes (X34) and the IF jumped past the first M30.
-        Dim file As String = TestStart.Run(4, Prg("O0001", "G0X40Z2", "#1=0", "WHILE[#1LT3]DO1", "G0U-2",
+        Dim file As String = TestStart.Run(4, TestStart.Prg("O0001", "G0X40Z2", "#1=0", "WHILE[#1LT3]DO1", "G0U-2",
             "#1=#1+1", "END1", "IF[#1EQ3]GOTO50", "M30", "N50G0X60Z10", "M30"))
-        Assert.Equal(Prg("O0001", "G0 X40 Z2", "#1=0", "WHILE [#1 LT 3] DO 1", "G0 U-2",
+        Assert.Equal(TestStart.Prg("O0001", "G0 X40 Z2", "#1=0", "WHILE [#1 LT 3] DO 1", "G0 U-2",
             "#1=#1+1", "END1", "IF [#1 EQ 3] GOTO 50", "M30", "N50 G0 X60 Z10", "M30"), IO.File.ReadAllText(file))
         Assert.Equal(60.0, moveType.Dnow, 2)
         Assert.Equal(10.0, moveType.Lnow, 2)
@@ -26,8 +22,8 @@ Public Class FormatTests
         ' A block of one or two characters kept its last one twice ("M5" became "M55"), and a
         ' block ending in ";" lost its spaces.
         TestStart.Begin()
-        Dim f As New ClsFmt980(Prg("G1X2Z3", "M5", "%", "G0X#1Z[#2+1];", "(G1X2)"))
-        Assert.Equal(Prg("G1 X2 Z3", "M5", "%", "G0 X#1 Z[#2+1] ;", "(G1X2)"), f.main())
+        Dim f As New ClsFmt980(TestStart.Prg("G1X2Z3", "M5", "%", "G0X#1Z[#2+1];", "(G1X2)"))
+        Assert.Equal(TestStart.Prg("G1 X2 Z3", "M5", "%", "G0 X#1 Z[#2+1] ;", "(G1X2)"), f.main())
         Assert.False(f.checkErr)
         ' Every opened program passes here: one of over 32767 characters must not overflow.
         Dim longPrg As String = String.Join(vbCrLf, Enumerable.Repeat("G1X20Z-5F0.1", 3000))
@@ -40,14 +36,14 @@ Public Class FormatTests
         ' are left alone; Siemens and GSK928TEa compare with signs. A Siemens label is no error.
         TestStart.Begin()
         TestStart.Boxes.Clear()
-        Assert.Equal(Prg("WHILE [#1 LT 10] DO 1", "#3=#3+1", "IF [#1 GT #2] THEN #3=5"),
-            New ClsFmtFanuc(Prg("WHILE[#1LT10]DO1", "#3 = #3 + 1", "IF[#1GT#2]THEN#3=5")).main())
-        Assert.Equal(Prg("IF [#1 EQ 1]", "ELSE", "ENDIF", "N10 WHILE [#1 LE 5]", "ENDW"),
-            New ClsFmtHnc(Prg("IF[#1EQ1]", "ELSE", "ENDIF", "N10 WHILE [#1 LE 5]", "ENDW")).main())
-        Assert.Equal(Prg("MA1:", "IF R1 >= 10 GOTOB MA1", "R1=R1+1", "G1 X20 Z-5"),
-            New ClsFmtSms(Prg("MA1:", "IF R1>=10 GOTOB MA1", "R1 = R1 + 1", "G1X20Z-5")).main())
-        Assert.Equal(Prg("if (r1 > 5) then P20", "r2=r1+1000"),
-            New ClsFmt928TEa(Prg("if (r1>5) then P20", "r2=r1+1000")).main())
+        Assert.Equal(TestStart.Prg("WHILE [#1 LT 10] DO 1", "#3=#3+1", "IF [#1 GT #2] THEN #3=5"),
+            New ClsFmtFanuc(TestStart.Prg("WHILE[#1LT10]DO1", "#3 = #3 + 1", "IF[#1GT#2]THEN#3=5")).main())
+        Assert.Equal(TestStart.Prg("IF [#1 EQ 1]", "ELSE", "ENDIF", "N10 WHILE [#1 LE 5]", "ENDW"),
+            New ClsFmtHnc(TestStart.Prg("IF[#1EQ1]", "ELSE", "ENDIF", "N10 WHILE [#1 LE 5]", "ENDW")).main())
+        Assert.Equal(TestStart.Prg("MA1:", "IF R1 >= 10 GOTOB MA1", "R1=R1+1", "G1 X20 Z-5"),
+            New ClsFmtSms(TestStart.Prg("MA1:", "IF R1>=10 GOTOB MA1", "R1 = R1 + 1", "G1X20Z-5")).main())
+        Assert.Equal(TestStart.Prg("if (r1 > 5) then P20", "r2=r1+1000"),
+            New ClsFmt928TEa(TestStart.Prg("if (r1>5) then P20", "r2=r1+1000")).main())
         Assert.Empty(TestStart.Boxes)
     End Sub
 
@@ -55,13 +51,13 @@ Public Class FormatTests
     Public Sub CheckReportsInvalidCodesWithTheirLineAndOnlyWarnsOfIgnoredOnes()
         TestStart.Begin()
         TestStart.Boxes.Clear()
-        Dim f As ClsFmtAll = New ClsFmtHnc(Prg("G00X40Z2", "G200X30", "G01 X20 O5"))
+        Dim f As ClsFmtAll = New ClsFmtHnc(TestStart.Prg("G00X40Z2", "G200X30", "G01 X20 O5"))
         f.main()
         Assert.True(f.checkErr)
         Assert.Equal({"无效G指令：G200；第2行，第1个字段处", "错误！未知代码：第3行，第3个字段处：O5"}, TestStart.Boxes)
 
         TestStart.Boxes.Clear()
-        f = New ClsFmt928(Prg("G00 X40 Z2", "G74 X20 Z-10 K2"))
+        f = New ClsFmt928(TestStart.Prg("G00 X40 Z2", "G74 X20 Z-10 K2"))
         f.main()
         Assert.False(f.checkErr)
         Assert.Equal({"本模拟系统目前不支持:G74，程序可以运行，该指令将被忽略"}, TestStart.Boxes)

@@ -16,10 +16,6 @@ Public Class GeometryTests
         End Sub
     End Class
 
-    Private Shared Function Prg(ParamArray lines() As String) As String
-        Return String.Join(vbCrLf, lines)
-    End Function
-
     ''' <summary>Runs the program with the cycle-start button and returns the points drawn.</summary>
     Private Shared Function Traced(ncType As Short, program As String) As List(Of PointF)
         TestStart.Open(ncType, program)
@@ -33,12 +29,6 @@ Public Class GeometryTests
         End Try
         Return tr.Pts
     End Function
-
-    Private Shared Sub AssertEnd(d As Single, l As Single)
-        Assert.Equal(d, moveType.Dnow, 2)
-        Assert.Equal(l, moveType.Lnow, 2)
-        Assert.Contains("程序运行结束！", TestStart.Main.TextBox2.Text)
-    End Sub
 
     Private Shared Function Has(pts As List(Of PointF), d As Single, l1 As Single, l2 As Single) As Boolean
         Return pts.Exists(Function(p) Math.Abs(p.X - d) < 0.05 And p.Y <= l1 And p.Y >= l2)
@@ -78,9 +68,9 @@ Public Class GeometryTests
 
     <Fact>
     Public Sub Gsk980ArcsFollowTheirCirclesAndEndAtTheirPoints()
-        Dim pts = Traced(0, Prg("G98 G00 X20 Z2", "G01 Z0 F300", "G03 X30 Z-5 R5", "G01 Z-10", "G02 X40 Z-15 R5", "M30"))
+        Dim pts = Traced(0, TestStart.Prg("G98 G00 X20 Z2", "G01 Z0 F300", "G03 X30 Z-5 R5", "G01 Z-10", "G02 X40 Z-15 R5", "M30"))
         Assert.Empty(TestStart.Boxes)
-        AssertEnd(40, -15)
+        TestStart.AssertEnd(40, -15)
         ' Middles of the arcs: G03 at (D27.07, L-1.46), G02 at (D32.93, L-13.54); the chords would
         ' pass through (D25, L-2.5) and (D35, L-12.5).
         Assert.Contains(pts, Function(p) Math.Abs(p.X - 27.07) < 0.3 And Math.Abs(p.Y + 1.46) < 0.3)
@@ -89,7 +79,7 @@ Public Class GeometryTests
 
     <Fact>
     Public Sub Gsk980ArcWithTooSmallARadiusShowsTheMessageAndStops()
-        TestStart.Run(0, Prg("G98 G00 X20 Z0", "G02 X20 Z-10 R1 F300", "G00 X60 Z10", "M30"))
+        TestStart.Run(0, TestStart.Prg("G98 G00 X20 Z0", "G02 X20 Z-10 R1 F300", "G00 X60 Z10", "M30"))
         Assert.Contains(TestStart.Boxes, Function(b) b.Contains("圆弧半径太小"))
         Assert.True(MdlVar.dataErr)
         Assert.Equal(20.0F, moveType.Dnow)
@@ -99,10 +89,10 @@ Public Class GeometryTests
 
     <Fact>
     Public Sub Gsk980G71RoughsAStepAndARoundToTheAllowanceAndReturns()
-        Dim pts = Traced(0, Prg("G98 G00 X50 Z2", "G71 U2 R0.5 F300", "G71 P10 Q20 U0.5 W0.2",
+        Dim pts = Traced(0, TestStart.Prg("G98 G00 X50 Z2", "G71 U2 R0.5 F300", "G71 P10 Q20 U0.5 W0.2",
             "N10 G00 X20", "G01 Z-10", "X30", "Z-20", "G03 X40 Z-25 R5", "N20 G01 X50", "M30"))
         Assert.Empty(TestStart.Boxes)
-        AssertEnd(50, 2)
+        TestStart.AssertEnd(50, 2)
         AssertNotBelow(pts,
             Function(L As Single)
                 Dim z As Single = L - 0.2F
@@ -121,10 +111,10 @@ Public Class GeometryTests
     <Fact>
     Public Sub Gsk980G71InABoreStepsOutward()
         ' Bore X30 to Z-10, X20 to Z-20, from a start inside at X10; U-0.4 leaves 0.2 a side.
-        Dim pts = Traced(0, Prg("G98 G00 X10 Z2", "G71 U1 R0.5 F300", "G71 P10 Q20 U-0.4 W0",
+        Dim pts = Traced(0, TestStart.Prg("G98 G00 X10 Z2", "G71 U1 R0.5 F300", "G71 P10 Q20 U-0.4 W0",
             "N10 G00 X30", "G01 Z-10", "X20", "Z-20", "N20 X10", "M30"))
         Assert.Empty(TestStart.Boxes)
-        AssertEnd(10, 2)
+        TestStart.AssertEnd(10, 2)
         AssertNotBelow(pts,
             Function(z As Single)
                 If z > 2 Then Return 1000
@@ -139,7 +129,7 @@ Public Class GeometryTests
 
     <Fact>
     Public Sub PauseHoldsTheToolUntilResumed()
-        TestStart.Open(0, Prg("G98 G00 X50 Z2", "G01 Z-30 F10", "M30"))
+        TestStart.Open(0, TestStart.Prg("G98 G00 X50 Z2", "G01 Z-30 F10", "M30"))
         TestStart.Main.sp2.PerformClick()
         Dim held As New List(Of Single)
         Dim n As Integer
@@ -162,7 +152,7 @@ Public Class GeometryTests
         Assert.Equal(held(0), held(1))
         ' Held on the way from the reference point (Z50) to Z-30.
         Assert.InRange(held(0), -29.0F, 49.0F)
-        AssertEnd(50, -30)
+        TestStart.AssertEnd(50, -30)
     End Sub
 
     ' The pocket contour: X30 to Z-5, down to X20 at Z-10, Z-15, back up to X30 at Z-20, Z-25, X50.
@@ -179,24 +169,24 @@ Public Class GeometryTests
     <Fact>
     Public Sub Gsk980G71WithZOnTheFirstContourBlockRoughsThePocket()
         Dim body() As String = {"G01 Z-5", "X20 Z-10", "Z-15", "X30 Z-20", "Z-25", "N20 X50", "M30"}
-        Dim pts = Traced(0, Prg({"G98 G00 X50 Z2", "G71 U2 R0.5 F300", "G71 P10 Q20 U0.5 W0", "N10 G00 X30 Z2"}.Concat(body).ToArray()))
+        Dim pts = Traced(0, TestStart.Prg({"G98 G00 X50 Z2", "G71 U2 R0.5 F300", "G71 P10 Q20 U0.5 W0", "N10 G00 X30 Z2"}.Concat(body).ToArray()))
         Assert.Empty(TestStart.Boxes)
-        AssertEnd(50, 2)
+        TestStart.AssertEnd(50, 2)
         AssertNotBelow(pts, Function(L) Pocket(L, 0.5, 0))
         ' The pocket floor is roughed at D22 before the pass along the contour at D20.5.
         Assert.True(Has(pts, 22, -11, -14))
         ' Without Z there the passes stop where the contour is first met and leave the pocket.
-        pts = Traced(0, Prg({"G98 G00 X50 Z2", "G71 U2 R0.5 F300", "G71 P10 Q20 U0.5 W0", "N10 G00 X30"}.Concat(body).ToArray()))
-        AssertEnd(50, 2)
+        pts = Traced(0, TestStart.Prg({"G98 G00 X50 Z2", "G71 U2 R0.5 F300", "G71 P10 Q20 U0.5 W0", "N10 G00 X30"}.Concat(body).ToArray()))
+        TestStart.AssertEnd(50, 2)
         Assert.False(Has(pts, 22, -11, -14))
     End Sub
 
     <Fact>
     Public Sub HncG71WithERoughsThePocketThenRunsTheContour()
-        Dim pts = Traced(2, Prg("G00 X50 Z2", "G71 U2 R1 P10 Q20 E0.5 Z0.2 F300",
+        Dim pts = Traced(2, TestStart.Prg("G00 X50 Z2", "G71 U2 R1 P10 Q20 E0.5 Z0.2 F300",
             "N10 G00 X30 Z2", "G01 Z-5", "X20 Z-10", "Z-15", "X30 Z-20", "Z-25", "N20 X50", "M30"))
         Assert.Empty(TestStart.Boxes)
-        AssertEnd(50, -25)
+        TestStart.AssertEnd(50, -25)
         AssertNotBelow(pts, Function(L) Pocket(L, 0, 0))
         Assert.True(Has(pts, 22, -11, -14))
     End Sub
@@ -204,10 +194,10 @@ Public Class GeometryTests
     <Fact>
     Public Sub Gsk980G72FacesInLayersAlongZ()
         ' From Z-20 at X60 inward: X40, Z-10, X20, Z0, X0.
-        Dim pts = Traced(0, Prg("G98 G00 X60 Z2", "G72 W1 R0.5 F300", "G72 P10 Q20 U0.5 W0.2",
+        Dim pts = Traced(0, TestStart.Prg("G98 G00 X60 Z2", "G72 W1 R0.5 F300", "G72 P10 Q20 U0.5 W0.2",
             "N10 G00 Z-20", "G01 X40", "Z-10", "X20", "Z0", "N20 X0", "M30"))
         Assert.Empty(TestStart.Boxes)
-        AssertEnd(60, 2)
+        TestStart.AssertEnd(60, 2)
         AssertNotBelow(pts,
             Function(L As Single)
                 Dim z As Single = L - 0.2F

@@ -4,12 +4,6 @@
 ''' </summary>
 Public Class Gsk928Tests
 
-    Private Shared Sub AssertEnd(ByVal d As Single, ByVal l As Single)
-        Assert.Equal(d, moveType.Dnow, 2)
-        Assert.Equal(l, moveType.Lnow, 2)
-        Assert.Contains("程序运行结束！", TestStart.Main.TextBox2.Text)
-    End Sub
-
     <Fact>
     Public Sub Gsk928MovesAndCyclesEndAtTheLastPoint()
         TestStart.Run(1, String.Join(vbCrLf, "G50 X" & TestStart.RefD & " Z" & TestStart.RefL, "M03 S2000",
@@ -18,7 +12,7 @@ Public Class Gsk928Tests
             "G00 X38 Z2", "G33 Z-8 P2", "G00 X42", "G92 X39 Z-8 P2",
             "G00 Z-12", "G75 X30 Z-15 E3 F300", "G00 X60 Z10", "M02"))
         Assert.Empty(TestStart.Boxes)
-        AssertEnd(60, 10)
+        TestStart.AssertEnd(60, 10)
     End Sub
 
     <Fact>
@@ -27,7 +21,7 @@ Public Class Gsk928Tests
         TestStart.Run(8, String.Join(vbCrLf, "G00 X42 Z2", "r1=38000", "G01 Xr1 F300",
             "G71 X30 I2 K0.5 P0050 Q0060 F300", "N0050 G01 Z-10", "N0060 X42", "G710 F300",
             "if (r1 > 37000) then P0090", "M02", "N0090 G00 X60 Z10", "M02"))
-        AssertEnd(60, 10)
+        TestStart.AssertEnd(60, 10)
     End Sub
 
     <Fact>
@@ -35,6 +29,6 @@ Public Class Gsk928Tests
         ' Two passes of N0100, back after the M98, then over the M02 at N0030.
         TestStart.Run(1, String.Join(vbCrLf, "N0000 G00 X40 Z2", "N0010 M98 P0100 L2", "N0020 M97 P0040",
             "N0030 M02", "N0040 G00 Z10", "N0050 M02", "N0100 G01 U-2 F300", "N0110 M99"))
-        AssertEnd(36, 10)
+        TestStart.AssertEnd(36, 10)
     End Sub
 End Class

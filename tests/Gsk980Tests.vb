@@ -4,19 +4,9 @@
 ''' </summary>
 Public Class Gsk980Tests
 
-    Private Shared Sub AssertEnd(ByVal d As Single, ByVal l As Single)
-        Assert.Equal(d, moveType.Dnow, 2)
-        Assert.Equal(l, moveType.Lnow, 2)
-        Assert.Contains("程序运行结束！", TestStart.Main.TextBox2.Text)
-    End Sub
-
-    Private Shared Function Prg(ParamArray lines() As String) As String
-        Return String.Join(vbCrLf, lines)
-    End Function
-
     <Fact>
     Public Sub Gsk980MovesAndCyclesEndAtTheLastPoint()
-        TestStart.Run(0, Prg("G98 M03 S2000", "G00 X42 Z2", "G01 X38 F300", "G02 X42 Z0 R2",
+        TestStart.Run(0, TestStart.Prg("G98 M03 S2000", "G00 X42 Z2", "G01 X38 F300", "G02 X42 Z0 R2",
             "G00 Z2", "G90 X36 Z-10 F300", "G94 X20 Z0 F300",
             "G71 U2 R0.5 F300", "G71 P10 Q20 U0.2 W0.1", "N10 G00 X30", "G01 Z-10", "N20 X42", "G70 P10 Q20",
             "G73 U2 W0 R2 F300", "G73 P30 Q40 U0 W0", "N30 G00 X32", "N40 G01 Z-8", "G70 P30 Q40",
@@ -24,38 +14,38 @@ Public Class Gsk980Tests
             "G00 X42 Z2", "G76 P010060 Q100 R0.1", "G76 X38 Z-8 R0 P1000 Q500 F2",
             "G92 X39 Z-8 F2", "G00 X60 Z10", "M30"))
         Assert.Empty(TestStart.Boxes)
-        AssertEnd(60, 10)
+        TestStart.AssertEnd(60, 10)
     End Sub
 
     <Fact>
     Public Sub FanucRoughsFinishesAndJumpsOnIf()
         ' If the jump failed, the program would end at the first M30, at the G70 start point.
-        TestStart.Run(4, Prg("G98", "G00 X42 Z2", "G71 U1 R0.5 F300", "G71 P10 Q20 U0 W0",
+        TestStart.Run(4, TestStart.Prg("G98", "G00 X42 Z2", "G71 U1 R0.5 F300", "G71 P10 Q20 U0 W0",
             "N10 G00 X30", "G01 Z-10", "N20 X42", "G70 P10 Q20",
             "#1=5", "IF [#1 GT 3] GOTO50", "M30", "N50 G00 X60 Z10", "M30"))
-        AssertEnd(60, 10)
+        TestStart.AssertEnd(60, 10)
     End Sub
 
     <Fact>
     Public Sub M98RunsTheSubprogramPTimesThenReturns()
-        TestStart.Run(0, Prg("G00 X40 Z2", "M98 P20010", "G00 Z10", "M30"),
-            New Dictionary(Of String, String) From {{"O0010.CNC", Prg("G01 U-2 F300", "M99")}})
-        AssertEnd(36, 10)
+        TestStart.Run(0, TestStart.Prg("G00 X40 Z2", "M98 P20010", "G00 Z10", "M30"),
+            New Dictionary(Of String, String) From {{"O0010.CNC", TestStart.Prg("G01 U-2 F300", "M99")}})
+        TestStart.AssertEnd(36, 10)
     End Sub
 
     <Fact>
     Public Sub G65JumpsWhileItsConditionHolds()
         ' #100 counts 0, 1, 2: three passes of N20, then H84 (jump if less) falls through.
-        TestStart.Run(0, Prg("G00 X40 Z2", "G65 H01 P#100 Q0", "N20 G01 U-2 F300",
+        TestStart.Run(0, TestStart.Prg("G00 X40 Z2", "G65 H01 P#100 Q0", "N20 G01 U-2 F300",
             "G65 H02 P#100 Q#100 R1", "G65 H84 P20 Q#100 R3", "G00 Z10", "M30"))
-        AssertEnd(34, 10)
+        TestStart.AssertEnd(34, 10)
     End Sub
 
     <Fact>
     Public Sub WhileLeavesAfterItsEndWhenFalse()
-        TestStart.Run(0, Prg("G00 X40 Z2", "#1=0", "WHILE [#1 LT 3] DO1", "G01 U-2 F300", "#1=#1+1",
+        TestStart.Run(0, TestStart.Prg("G00 X40 Z2", "#1=0", "WHILE [#1 LT 3] DO1", "G01 U-2 F300", "#1=#1+1",
             "END1", "G00 Z10", "M30"))
-        AssertEnd(34, 10)
+        TestStart.AssertEnd(34, 10)
     End Sub
 
     <Fact>
@@ -64,9 +54,9 @@ Public Class Gsk980Tests
             Dim offL As Single = TestStart.Main.offL
             ' From the reference point, which becomes Z100: the view shifts by 100 - RefL.
             Dim shift As Single = 100 - TestStart.RefL
-            TestStart.Run(0, Prg("G50 X" & TestStart.RefD & " Z100", "G00 X60 Z10", "G28 U0 W0", "M30"))
+            TestStart.Run(0, TestStart.Prg("G50 X" & TestStart.RefD & " Z100", "G00 X60 Z10", "G28 U0 W0", "M30"))
             Assert.Equal(offL - shift, TestStart.Main.offL, 2)
-            AssertEnd(TestStart.RefD, 100)
+            TestStart.AssertEnd(TestStart.RefD, 100)
         Finally
             TestStart.Main.setBlank()
         End Try

@@ -8,13 +8,6 @@ Public Class HncTests
         TestStart.Run(2, prg, subFiles)
     End Sub
 
-    Private Shared Sub AssertEnd(ByVal d As Single, ByVal l As Single)
-        Assert.Equal(d, moveType.Dnow, 3)
-        Assert.Equal(l, moveType.Lnow, 3)
-        Assert.Contains("程序运行结束！", TestStart.Main.TextBox2.Text)
-        Assert.Empty(TestStart.Boxes)
-    End Sub
-
     <Fact>
     Public Sub ProgramWithCyclesArcsSubprogramAndG91EndsAtItsLastPoint()
         Dim subs As New Dictionary(Of String, String)
@@ -30,7 +23,7 @@ Public Class HncTests
             "G80 X48 Z-30 I-1 F100", "G81 X20 Z-1 F80", "G82 X47 Z-20 F2",
             "G76 C2 R-3 E1.3 A60 X45.4 Z-20 K1.3 U0.1 V0.1 Q0.6 F2",
             "M98 P1001 L2", "G91 G01 X-3 Z-2", "M30"}), subs)
-        AssertEnd(47, 0)
+        TestStart.AssertEnd(47, 0)
     End Sub
 
     ''' <summary>
@@ -42,7 +35,7 @@ Public Class HncTests
     Public Sub IfRunsOneBranchAndElseSkipsToEndif(ByVal v As Integer, ByVal d As Single, ByVal l As Single)
         RunHnc(String.Join(vbCrLf, {
             "%0002", "G00 X52 Z10", "#1=" & v, "IF [#1 EQ 1]", "G00 X40 Z5", "ELSE", "G00 X30 Z8", "ENDIF", "M30"}))
-        AssertEnd(d, l)
+        TestStart.AssertEnd(d, l)
     End Sub
 
     ''' <summary>
@@ -53,6 +46,6 @@ Public Class HncTests
         RunHnc(String.Join(vbCrLf, {
             "%0003", "#1=0", "G00 X40 Z2", "WHILE [#1 LT 3]", "G91 G01 Z-2 F100", "#1=#1+1", "ENDW",
             "G90 G00 X[#1*10]", "M30"}))
-        AssertEnd(30, -4)
+        TestStart.AssertEnd(30, -4)
     End Sub
 End Class

@@ -10,13 +10,6 @@ Public Class SmsTests
         TestStart.Run(3, prg, subFiles)
     End Sub
 
-    Private Shared Sub AssertEnd(ByVal d As Single, ByVal l As Single)
-        Assert.Equal(d, moveType.Dnow, 3)
-        Assert.Equal(l, moveType.Lnow, 3)
-        Assert.Contains("程序运行结束！", TestStart.Main.TextBox2.Text)
-        Assert.Empty(TestStart.Boxes)
-    End Sub
-
     <Fact>
     Public Sub ProgramWithCyclesArcsThreadSubprogramAndG91EndsAtItsLastPoint()
         Dim subs As New Dictionary(Of String, String)
@@ -28,7 +21,7 @@ Public Class SmsTests
             "_CNAME=""KONTUR""", "R105=9 R106=0.2 R108=1 R109=0 R110=1 R111=0.3 R112=0.1", "LCYC95",
             "R100=48 R101=0 R102=48 R103=-25 R104=1.5 R105=1 R106=0.1 R109=2 R110=1 R111=0.9 R112=0 R113=3",
             "LCYC97", "L10 P2", "G91 G00 X-2 Z-1", "M30"}), subs)
-        AssertEnd(46, 1)
+        TestStart.AssertEnd(46, 1)
     End Sub
 
     ''' <summary>
@@ -39,7 +32,7 @@ Public Class SmsTests
         RunSms(String.Join(vbCrLf, {
             "R1=0", "G00 X40 Z2", "GOTOF MB1", "G00 X30 Z8", "MB1: R2=2",
             "MA1: G91 G01 Z=-R2 F0.2", "R1=R1+1", "IF R1 < 3 GOTOB MA1", "G90", "M30"}))
-        AssertEnd(40, -4)
+        TestStart.AssertEnd(40, -4)
     End Sub
 
     ''' <summary>
@@ -57,7 +50,7 @@ Public Class SmsTests
                 moveTime.lTotal = 0
                 RunSms(String.Join(vbCrLf, {"G00 X52 Z2", "_CNAME=""KONTUR""",
                     "R105=" & r105 & " R106=0.2 R108=1 R109=0 R110=1 R111=0.3 R112=0.1", "LCYC95", "M30"}), subs)
-                AssertEnd(52, 2)
+                TestStart.AssertEnd(52, 2)
                 len(r105) = moveTime.lTotal
             Next
         Finally

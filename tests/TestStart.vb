@@ -83,6 +83,18 @@ Public Module TestStart
         Return file
     End Function
 
+    Public Function Prg(ParamArray lines() As String) As String
+        Return String.Join(vbCrLf, lines)
+    End Function
+
+    ''' <summary>The run ended at (d, l) with 程序运行结束！ and no message box.</summary>
+    Public Sub AssertEnd(ByVal d As Single, ByVal l As Single)
+        Assert.Equal(d, moveType.Dnow, 2)
+        Assert.Equal(l, moveType.Lnow, 2)
+        Assert.Contains("程序运行结束！", Main.TextBox2.Text)
+        Assert.Empty(Boxes)
+    End Sub
+
     ''' <summary>frmToolsType: choose a layout, then 选择刀具 (shows the picker and builds clstool1).</summary>
     Public Sub ChooseType(ByVal rb As Integer)
         Dim f = Global.Elf2014.My.MyProject.Forms.frmToolsType
