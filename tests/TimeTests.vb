@@ -3,21 +3,32 @@
 ''' </summary>
 Public Class TimeTests
 
-    <Fact>
-    Public Sub TimeOfFeedRapidAndToolChangeIsAddedUp()
-        ' From the reference point a rapid to X20 Z0 takes the longer of its Z and X (radial)
-        ' times at 6000 and 3000 mm/min; then 50 mm at F100 mm/min is 30 s.
-        TestStart.Open(0, "G98 G00 X20 Z0" & vbCrLf & "T0202" & vbCrLf & "G01 X20 Z-50 F100" & vbCrLf & "M30")
+    Private Shared Function timeOf(ByVal program As String) As frmTime
+        TestStart.Open(0, program)
         Dim f As frmTime = Global.Elf2014.My.MyProject.Forms.frmTime
         f.Show()
         f.txtRapidV.Text = "6000"
         f.txtRapidVx.Text = "3000"
         f.Button1.PerformClick()
         f.Hide()
+        Return f
+    End Function
+
+    ''' <summary>
+    ''' From the reference point a rapid to X20 Z0 takes the longer of its Z and X (radial) times at
+    ''' 6000 and 3000 mm/min; then 50 mm at F100 mm/min is 30 s, and so is 50 mm at F0.2 mm/rev
+    ''' and S500.
+    ''' </summary>
+    <Fact>
+    Public Sub TimeOfFeedRapidAndToolChangeIsAddedUp()
+        Dim f As frmTime = timeOf(TestStart.Prg("G98 G00 X20 Z0", "T0202", "G01 X20 Z-50 F100", "M30"))
         Dim rapid As Double = Math.Max(Math.Abs(TestStart.RefL) / 6000, (TestStart.RefD - 20) / 2 / 3000) * 60
         Assert.Equal(30 + rapid, frmTime.allTime, 2)
         Assert.Equal(1, frmTime.changeToolTimes)
         Assert.False(frmTime.onlyTime)
         Assert.Contains(Math.Round(frmTime.allTime, 1).ToString(), f.lblTime.Text)
+
+        timeOf(TestStart.Prg("G99 S500 G00 X20 Z0", "G01 X20 Z-50 F0.2", "M30"))
+        Assert.Equal(30 + rapid, frmTime.allTime, 2)
     End Sub
 End Class
