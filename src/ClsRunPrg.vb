@@ -106,9 +106,9 @@ Public Class ClsRunPrg
                 Left(prgLns(runNumber), 1) = "(" Then
                     Continue For
                 End If
-                ' Dwell lines never reach the interpreter. They only pump events (speedMark + 1)
-                ' times, two DoEvents each.
-                If prgLns(runNumber).Contains("G04") Or prgLns(runNumber).Contains("G4") Then
+                ' Dwell lines (a G04 or G4 word, not G40-G42) never reach the interpreter. They only
+                ' pump events (speedMark + 1) times, two DoEvents each.
+                If Array.IndexOf(Split(prgLns(runNumber), " "), "G04") >= 0 Or Array.IndexOf(Split(prgLns(runNumber), " "), "G4") >= 0 Then
                     For musi As Long = 0 To frmLathe.speedMark
                         My.Application.DoEvents()
                         My.Application.DoEvents()

@@ -3,7 +3,7 @@
 ''' </summary>
 Public Class MainWindowTests
 
-    Private Const prg As String = "G00 X30 Z2" & vbCrLf & "G01 Z-20 F100" & vbCrLf & "G01 X40" & vbCrLf & "M30"
+    Private Const prg As String = "G00 X30 Z2" & vbCrLf & "G01 Z-20 F100" & vbCrLf & "G04 X1" & vbCrLf & "G42 G01 X40" & vbCrLf & "M30"
 
     <Fact>
     Public Sub StartRunsTheTrialCheckAndARunEndsAtTheLastPoint()
