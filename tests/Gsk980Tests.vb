@@ -18,6 +18,12 @@ Public Class Gsk980Tests
     End Sub
 
     <Fact>
+    Public Sub AThreadWithoutSpindleSpeedShowsItsMessage()
+        TestStart.Run(0, TestStart.Prg("G00 X42 Z2", "G92 X39 Z-8 F2", "M30"))
+        Assert.Equal({"车螺纹必须有适当的主轴转速。"}, TestStart.Boxes)
+    End Sub
+
+    <Fact>
     Public Sub FanucRoughsFinishesAndJumpsOnIf()
         ' If the jump failed, the program would end at the first M30, at the G70 start point.
         TestStart.Run(4, TestStart.Prg("G98", "G00 X42 Z2", "G71 U1 R0.5 F300", "G71 P10 Q20 U0 W0",
