@@ -190,21 +190,20 @@ Public Class ClsFmtAll
             index1 = InStr(1, Larr(l1), "IF", CompareMethod.Text) : start = 0
             index2 = InStr(Larr(l1), "WHILE")
             If index1 > 0 Then start = index1
-            ' If a line holds both IF and WHILE, the scan for comparison operators starts at
-            ' WHILE.
-            If index2 > 0 Then start = index2
+            ' If a line holds both IF and WHILE, the scan for comparison operators starts after
+            ' WHILE, so the LE inside the word WHILE is not taken for one.
+            If index2 > 0 Then start = index2 + 5
 
             If start > 0 Then
                 For l2 = 0 To UBound(arr2)
                     index3 = InStr(start, Larr(l1), arr2(l2), CompareMethod.Text)
-                    ' LE inside WHILE itself (index2 + 3) is not a comparison word.
                     If index3 > 4 And index3 > index2 + 3 Then
                         If Mid(Larr(l1), index3 - 1, 1) <> " " Then
-                            Larr(l1) = Replace(Larr(l1), arr2(l2), " " & arr2(l2))
+                            Larr(l1) = Left(Larr(l1), start - 1) & Replace(Larr(l1), arr2(l2), " " & arr2(l2), start)
                         End If
-                        index3 = InStr(Larr(l1), arr2(l2))
+                        index3 = InStr(start, Larr(l1), arr2(l2))
                         If Mid(Larr(l1), index3 + Len(arr2(l2)), 1) <> " " Then
-                            Larr(l1) = Replace(Larr(l1), arr2(l2), arr2(l2) & " ")
+                            Larr(l1) = Left(Larr(l1), start - 1) & Replace(Larr(l1), arr2(l2), arr2(l2) & " ", start)
                         End If
                     End If
                 Next

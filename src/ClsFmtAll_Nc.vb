@@ -139,10 +139,13 @@ Public Class ClsFmtSms
         vMark = "R"
     End Sub
     ''' <summary>
-    ''' 标号（NAME:）不是地址字，检查前去掉。
+    ''' 标号（NAME:）不是地址字，检查前去掉；按名调用的子程序（SUBA、KONTUR，同line_SmsNew）也去掉。
     ''' </summary>
     Public Overrides Sub CheckPrg(ByRef fstr As String)
-        Dim s As String = Text.RegularExpressions.Regex.Replace(fstr, "(?m)^[A-Za-z_]\w*: ?", "")
-        MyBase.CheckPrg(s)
+        Dim s() As String = Split(Text.RegularExpressions.Regex.Replace(fstr, "(?m)^[A-Za-z_]\w*: ?", ""), vbCrLf)
+        For i As Integer = 0 To UBound(s)
+            s(i) = Join(Array.FindAll(Split(s(i)), Function(w) Array.IndexOf(Split(keywordStr), w) >= 0 Or Not w Like "[A-Z][A-Z]*" Or w Like "*[!A-Z0-9_]*"), " ")
+        Next
+        MyBase.CheckPrg(Join(s, vbCrLf))
     End Sub
 End Class

@@ -328,7 +328,7 @@ Public Class frmMain
         dlg.Filter = "工艺文件|*.txt"
         If dlg.ShowDialog() <> DialogResult.OK Then Exit Sub
         ClsPrj.prjTxtName = dlg.FileName
-        If clsRunPrg1 Is Nothing Then clsRunPrg1 = New ClsRunPrg(frmPrg1.prgFileName)
+        If Not running Then clsRunPrg1 = New ClsRunPrg(frmPrg1.prgFileName)
         ClsPrj.readData()
         ClsPrj.saveTxtFile()
     End Sub
