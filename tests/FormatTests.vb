@@ -7,10 +7,11 @@ Public Class FormatTests
     <Fact>
     Public Sub OpenedProgramComesBackSpacedAndRunsAsSaved()
         ' Unspaced, the WHILE, IF and move blocks would not run: the run ends at X60 Z10 only if the
-        ' loop made three passes (X34) and the IF jumped past the first M30.
-        Dim file As String = TestStart.Run(4, TestStart.Prg("O0001", "G0X40Z2", "#1=0", "WHILE[#1LT3]DO1", "G0U-2",
+        ' loop made three passes (X34) and the IF jumped past the first M30. LE is spaced after WHILE,
+        ' which holds the same two letters.
+        Dim file As String = TestStart.Run(4, TestStart.Prg("O0001", "G0X40Z2", "#1=0", "WHILE[#1LE2]DO1", "G0U-2",
             "#1=#1+1", "END1", "IF[#1EQ3]GOTO50", "M30", "N50G0X60Z10", "M30"))
-        Assert.Equal(TestStart.Prg("O0001", "G0 X40 Z2", "#1=0", "WHILE [#1 LT 3] DO 1", "G0 U-2",
+        Assert.Equal(TestStart.Prg("O0001", "G0 X40 Z2", "#1=0", "WHILE [#1 LE 2] DO 1", "G0 U-2",
             "#1=#1+1", "END1", "IF [#1 EQ 3] GOTO 50", "M30", "N50 G0 X60 Z10", "M30"), IO.File.ReadAllText(file))
         Assert.Equal(60.0, moveType.Dnow, 2)
         Assert.Equal(10.0, moveType.Lnow, 2)

@@ -42,22 +42,50 @@ Public Class ProjectTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Answers the dialogs that the menu command opens, in turn: an input box gets the next text in
+    ''' its text box, a file dialog in its file name box; then OK / Save.
+    ''' </summary>
+    Private Shared Sub Answer(ByVal menu As ToolStripMenuItem, ParamArray texts() As String)
+        Dim q As New Queue(Of String)(texts)
+        Dim t As New Timer With {.Interval = 30}
+        AddHandler t.Tick, Sub()
+                               For Each f As Form In Application.OpenForms
+                                   If f.Modal AndAlso f.AcceptButton IsNot Nothing AndAlso q.Count > 0 Then
+                                       For Each c As Control In f.Controls
+                                           If TypeOf c Is TextBox Or (c.GetType() Is GetType(ComboBox) AndAlso c.Text = "") Then c.Text = q.Peek()
+                                       Next
+                                       q.Dequeue()
+                                       f.AcceptButton.PerformClick()
+                                       Exit For
+                                   End If
+                               Next
+                           End Sub
+        t.Start()
+        Try
+            menu.PerformClick()
+        Finally
+            t.Stop()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' 工艺文件 lists the program open in the program window, not one that ran before it.
+    ''' </summary>
     <Fact>
-    Public Sub ProcessDocumentNamesControllerBlankZeroTimeAndProgram()
+    Public Sub ProcessDocumentNamesControllerBlankZeroTimeAndTheOpenProgram()
+        TestStart.Run(3, "G00 X40 Z5" & vbCrLf & "M30")
         Dim prg As String = TestStart.Open(3, "G00 X30 Z2" & vbCrLf & "M30")
         setBlank("50", "100", 1)
-        TestStart.Main.clsRunPrg1 = New ClsRunPrg(prg)
-        ClsPrj.prjTxtName = IO.Path.ChangeExtension(prg, ".txt")
-        ClsPrj.wpName = "轴-01"
-        ClsPrj.mySay = "试切"
-        ClsPrj.readData()
-        ClsPrj.saveTxtFile()
-        Dim doc As String = IO.File.ReadAllText(ClsPrj.prjTxtName, Text.Encoding.Default)
+        Dim txt As String = IO.Path.ChangeExtension(prg, ".txt")
+        Answer(TestStart.Main.工艺文件ToolStripMenuItem, "轴-01", "试切", txt)
+        Dim doc As String = IO.File.ReadAllText(txt, Text.Encoding.Default)
         Assert.Contains("适用数控系统：西门子801/802", doc)
         Assert.Contains("轴-01", doc)
         Assert.Contains("外径：50", doc)
         Assert.Contains("工件左端面", doc)
         Assert.Contains("单件加工时间：", doc)
         Assert.Contains("G00 X30 Z2", doc)
+        Assert.DoesNotContain("G00 X40 Z5", doc)
     End Sub
 End Class

@@ -62,4 +62,19 @@ Public Class SmsTests
         Assert.True(len(1) > 0 And len(1) <> len(5))
         Assert.Equal(len(1) + len(5), len(9), 2)
     End Sub
+
+    ''' <summary>
+    ''' A subprogram called by its name (SUBA.SPF beside the program) passes the check on opening and
+    ''' runs; a wrong G code on a program with such a call is still an error.
+    ''' </summary>
+    <Fact>
+    Public Sub SubprogramCalledByNamePassesTheCheckAndRuns()
+        Dim subs As New Dictionary(Of String, String)
+        subs("SUBA.SPF") = "G91 G01 X-2 F0.2" & vbCrLf & "G90" & vbCrLf & "M17"
+        RunSms(TestStart.Prg("G00 X40 Z2", "SUBA P2", "M30"), subs)
+        Assert.DoesNotContain("（程序有错误）", TestStart.Main.frmPrg1.Text)
+        TestStart.AssertEnd(36, 2)
+        TestStart.Open(3, TestStart.Prg("SUBA", "G200 X30", "M30"))
+        Assert.Contains("（程序有错误）", TestStart.Main.frmPrg1.Text)
+    End Sub
 End Class
