@@ -58,4 +58,36 @@ Public Class MainWindowTests
         Assert.Equal(40.0F, moveType.Dnow)
         Assert.Contains("程序运行结束！", m.TextBox2.Text)
     End Sub
+
+    ''' <summary>
+    ''' 设定毛坯 draws the blank with its bore, and a facing cut at Z0 leaves the blank left of the
+    ''' chosen zero (工件右端面 60, 工件左端面 0, 右端面内2mm 58 mm from its left end) and cuts it right
+    ''' of it; a size that is not a number gives the message and keeps the blank.
+    ''' </summary>
+    <Fact>
+    Public Sub BlankTakesItsSizesBoreAndZeroAndRefusesANonNumber()
+        TestStart.Begin()
+        Dim m As frmMain = TestStart.Main
+        Dim blue = Function(z As Single, r As Single) CType(m.PictureBox1.Image, Bitmap).GetPixel(CInt(z * m.per), CInt((m.offHD - r) * m.per)).ToArgb() = Color.SteelBlue.ToArgb()
+        Try
+            m.txtBD.Text = "40" : m.txtBDin.Text = "20" : m.txtBL.Text = "60" : m.txtBLin.Text = "30" : m.txtPer.Text = "3"
+            Dim zeros() As Single = {60, 0, 58}
+            For i As Integer = 0 To 2
+                m.cmbZero.SelectedIndex = i
+                m.btnBlank.PerformClick()
+                Assert.True(blue(25, 5) And blue(59, 15))
+                Assert.False(blue(59, 5) Or blue(59, 25))
+                TestStart.Run(0, TestStart.Prg("G00 X44", "Z0", "G01 X0 F300", "G00 X44", "M30"))
+                Assert.False(blue(zeros(i) + 1, 15))
+                If zeros(i) > 0 Then Assert.True(blue(zeros(i) - 1, 15))
+            Next
+            m.txtBD.Text = "5O"
+            m.btnBlank.PerformClick()
+            Assert.Equal({"毛坯尺寸必须是数字！"}, TestStart.Boxes)
+            Assert.Equal(40.0F, m.bDn)
+        Finally
+            m.txtBD.Text = "50" : m.txtBDin.Text = "0" : m.txtBL.Text = "100" : m.txtBLin.Text = "0" : m.cmbZero.SelectedIndex = 0
+            m.btnBlank.PerformClick()
+        End Try
+    End Sub
 End Class

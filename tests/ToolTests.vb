@@ -162,4 +162,20 @@ Public Class ToolTests
             mT = "01"
         End Try
     End Sub
+
+    ''' <summary>安装说明 in the turret layout opens frmTLcate_a, the one in the gang-tool layout frmtLocatePD_a.</summary>
+    <Fact>
+    Public Sub InstallationHelpOpensFromBothLayoutWindows()
+        TestStart.Begin()
+        Forms.frmTLocate.Show()
+        Forms.frmTLocate.Button1.PerformClick()
+        Assert.True(Forms.frmTLcate_a.Visible)
+        Forms.frmTLcate_a.Button1.PerformClick()
+        Forms.frmTLocate.Close()
+        Forms.frmTLocatePD.Show()
+        Forms.frmTLocatePD.Button1.PerformClick()
+        Assert.True(Forms.frmtLocatePD_a.Visible)
+        Forms.frmtLocatePD_a.Button1.PerformClick()
+        Forms.frmTLocatePD.Close()
+    End Sub
 End Class
