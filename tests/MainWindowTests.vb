@@ -77,7 +77,7 @@ Public Class MainWindowTests
                 m.btnBlank.PerformClick()
                 Assert.True(blue(25, 5) And blue(59, 15))
                 Assert.False(blue(59, 5) Or blue(59, 25))
-                TestStart.Run(0, TestStart.Prg("G00 X44", "Z0", "G01 X0 F300", "G00 X44", "M30"))
+                TestStart.Run(0, TestStart.Prg("T0101 G00 X44", "Z0", "G01 X0 F300", "G00 X44", "M30"))
                 Assert.False(blue(zeros(i) + 1, 15))
                 If zeros(i) > 0 Then Assert.True(blue(zeros(i) - 1, 15))
             Next
