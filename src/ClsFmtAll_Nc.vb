@@ -143,8 +143,9 @@ Public Class ClsFmtSms
     ''' </summary>
     Public Overrides Sub CheckPrg(ByRef fstr As String)
         Dim s() As String = Split(Text.RegularExpressions.Regex.Replace(fstr, "(?m)^[A-Za-z_]\w*: ?", ""), vbCrLf)
+        Dim kw() As String = Split(keywordStr)
         For i As Integer = 0 To UBound(s)
-            s(i) = Join(Array.FindAll(Split(s(i)), Function(w) Array.IndexOf(Split(keywordStr), w) >= 0 Or Not w Like "[A-Z][A-Z]*" Or w Like "*[!A-Z0-9_]*"), " ")
+            s(i) = Join(Array.FindAll(Split(s(i)), Function(w) Array.IndexOf(kw, w) >= 0 Or Not line_SmsNew.isSubName(w)), " ")
         Next
         MyBase.CheckPrg(Join(s, vbCrLf))
     End Sub

@@ -44,7 +44,7 @@ Public Class line_SmsNew
         Dim subName As String = ""
         If strL <> "" And IsNumeric(strL) Then subName = "L" & strL
         For Each w As String In LineAr
-            If w Like "[A-Z][A-Z]*" And Not w Like "*[!A-Z0-9_]*" Then subName = w
+            If isSubName(w) Then subName = w
         Next
         If subName <> "" Then
             Dim subP As Int16 = 1
@@ -127,6 +127,13 @@ Public Class line_SmsNew
                 mG_98 = "99"
         End Select
     End Sub
+
+    ''' <summary>
+    ''' A subprogram name: two capital letters, then capitals, digits or _ (ClsFmtSms.CheckPrg passes these too).
+    ''' </summary>
+    Friend Shared Function isSubName(ByVal w As String) As Boolean
+        Return w Like "[A-Z][A-Z]*" And Not w Like "*[!A-Z0-9_]*"
+    End Function
 
     ''' <summary>
     ''' A number, or X=R1, XR1, X=R1+2: the R-parameter expression is worked out by MacroSmsNew.
