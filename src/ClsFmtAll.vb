@@ -197,7 +197,7 @@ Public Class ClsFmtAll
             If start > 0 Then
                 For l2 = 0 To UBound(arr2)
                     index3 = InStr(start, Larr(l1), arr2(l2), CompareMethod.Text)
-                    If index3 > 4 And index3 > index2 + 3 Then
+                    If index3 > 4 And index3 > index2 Then
                         If Mid(Larr(l1), index3 - 1, 1) <> " " Then
                             Larr(l1) = Left(Larr(l1), start - 1) & Replace(Larr(l1), arr2(l2), " " & arr2(l2), start)
                         End If
