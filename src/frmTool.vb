@@ -14,12 +14,7 @@ Public Class frmTool
     ''' </summary>
     Private Sub frmTool_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.VisibleChanged
         If Not Me.Visible Then Exit Sub
-        Dim sel() As String
-        If frmToolsType.toolsType = 1 Then
-            sel = ClsTool_a.selTools
-        Else
-            sel = ClsTool.selTools
-        End If
+        Dim sel() As String = curSelTools()
         Dim cbs() As ComboBox = {ComboBox1, ComboBox2, ComboBox3, ComboBox4}
         For i As Short = 0 To 3
             cbs(i).Items.Clear()
@@ -33,6 +28,14 @@ Public Class frmTool
         RadioButton1.Checked = Not hindTool
     End Sub
 
+    ''' <summary>
+    ''' The selTools of the current layout: the turret's (type 1) or the single tool's.
+    ''' </summary>
+    Private Function curSelTools() As String()
+        If frmToolsType.toolsType = 1 Then Return ClsTool_a.selTools
+        Return ClsTool.selTools
+    End Function
+
     Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
         If OpenFileDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then TextBox1.Text = OpenFileDialog1.FileName
     End Sub
@@ -42,12 +45,7 @@ Public Class frmTool
     ''' the current one where it stands.
     ''' </summary>
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
-        Dim sel() As String
-        If frmToolsType.toolsType = 1 Then
-            sel = ClsTool_a.selTools
-        Else
-            sel = ClsTool.selTools
-        End If
+        Dim sel() As String = curSelTools()
         Dim cbs() As ComboBox = {ComboBox1, ComboBox2, ComboBox3, ComboBox4}
         Dim userTool As Boolean = False
         ClsPrj.tlnmTxt = ""
