@@ -305,7 +305,7 @@ L0:
         ClsBinFile.readThreeInt32(20810)
         Dim isn As Integer = ClsBinFile.sn
         Dim strSNNow As Object
-        strSNNow = "SN" + Trim(Str(isn))
+        strSNNow = "SN" + Format(isn, "000000")
         firstTimes = ClsBinFile.firstTimes
         times = ClsBinFile.oldTimes + 1
         strTimes = Str(times)

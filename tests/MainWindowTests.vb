@@ -18,6 +18,29 @@ Public Class MainWindowTests
     End Sub
 
     ''' <summary>
+    ''' A serial drawn with a leading 0 ("SN012345", 12345 in the data file) matches when read back;
+    ''' another serial in the file does not.
+    ''' </summary>
+    <Fact>
+    Public Sub SerialWithALeadingZeroMatchesTheDataFile()
+        TestStart.Begin()
+        Dim loga As New CLSLoga
+        Dim savedSN As String = GetSetting("CNCLatheElf", "main", "SN", "")
+        loga.SNIsOK()
+        Dim savedFileSn As Integer = ClsBinFile.sn
+        Try
+            SaveSetting("CNCLatheElf", "main", "SN", "SN012345")
+            ClsBinFile.writeFile_ModiSn(12345)
+            Assert.True(loga.SNIsOK())
+            ClsBinFile.writeFile_ModiSn(12346)
+            Assert.False(loga.SNIsOK())
+        Finally
+            SaveSetting("CNCLatheElf", "main", "SN", savedSN)
+            ClsBinFile.writeFile_ModiSn(savedFileSn)
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' Single-block mode waits after each block for the cycle-start button; a reset or an
     ''' emergency stop while it waits ends the run; after an emergency stop nothing runs until
     ''' 《恢复》, and the next run starts clean.
