@@ -41,10 +41,11 @@ Public Class frmTool
     End Sub
 
     ''' <summary>
-    ''' Writes the choice into selTools and ClsPrj.tlnmTxt, then builds the tools again and draws
-    ''' the current one where it stands.
+    ''' Hides the tools as they are drawn, writes the choice into selTools and ClsPrj.tlnmTxt, then
+    ''' builds the tools again and draws the current one where it stands.
     ''' </summary>
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
+        frmMain.clstool1.hideTool(moveType.mT, moveType.Dnow, moveType.Lnow)
         Dim sel() As String = curSelTools()
         Dim cbs() As ComboBox = {ComboBox1, ComboBox2, ComboBox3, ComboBox4}
         Dim userTool As Boolean = False
@@ -60,7 +61,6 @@ Public Class frmTool
             strToolName = ""
         End If
 
-        frmMain.clstool1.hideTool(moveType.mT, moveType.Dnow, moveType.Lnow)
         If frmToolsType.toolsType = 0 Then hindTool = RadioButton2.Checked
         frmMain.clstool1.main()
         frmMain.clstool1.showTool(moveType.mT, moveType.Dnow, moveType.Lnow)
