@@ -328,7 +328,13 @@ Public Class frmMain
         dlg.Filter = "工艺文件|*.txt"
         If dlg.ShowDialog() <> DialogResult.OK Then Exit Sub
         ClsPrj.prjTxtName = dlg.FileName
-        If Not running Then clsRunPrg1 = New ClsRunPrg(frmPrg1.prgFileName)
+        If Not running Then
+            ' ClsRunPrg's New also writes its text into ClsPrj.subPrgLines, which holds the
+            ' subprogram of the last run.
+            Dim subLines As String = ClsPrj.subPrgLines
+            clsRunPrg1 = New ClsRunPrg(frmPrg1.prgFileName)
+            ClsPrj.subPrgLines = subLines
+        End If
         ClsPrj.readData()
         ClsPrj.saveTxtFile()
     End Sub

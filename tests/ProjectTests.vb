@@ -88,4 +88,17 @@ Public Class ProjectTests
         Assert.Contains("G00 X30 Z2", doc)
         Assert.DoesNotContain("G00 X40 Z5", doc)
     End Sub
+
+    ''' <summary>
+    ''' After a run that called a subprogram, 工艺文件 lists the subprogram's own text under 《十一》.
+    ''' </summary>
+    <Fact>
+    Public Sub ProcessDocumentListsTheSubprogramThatRan()
+        Dim prg As String = TestStart.Run(0, TestStart.Prg("G00 X40 Z2", "M98 P10010", "M30"),
+            New Dictionary(Of String, String) From {{"O0010.CNC", TestStart.Prg("G01 U-2 F300", "M99")}})
+        Dim txt As String = IO.Path.ChangeExtension(prg, ".txt")
+        Answer(TestStart.Main.工艺文件ToolStripMenuItem, "轴-02", "子程序", txt)
+        Dim doc As String = IO.File.ReadAllText(txt, Text.Encoding.Default)
+        Assert.Contains("子程序文件内容：" & vbCrLf & "G01 U-2 F300", doc)
+    End Sub
 End Class
