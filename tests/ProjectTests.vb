@@ -90,7 +90,8 @@ Public Class ProjectTests
     End Sub
 
     ''' <summary>
-    ''' After a run that called a subprogram, 工艺文件 lists the subprogram's own text under 《十一》.
+    ''' After a run that called a subprogram, 工艺文件 lists the subprogram's own text under 《十一》;
+    ''' after a run that called none, it says 无.
     ''' </summary>
     <Fact>
     Public Sub ProcessDocumentListsTheSubprogramThatRan()
@@ -98,7 +99,9 @@ Public Class ProjectTests
             New Dictionary(Of String, String) From {{"O0010.CNC", TestStart.Prg("G01 U-2 F300", "M99")}})
         Dim txt As String = IO.Path.ChangeExtension(prg, ".txt")
         Answer(TestStart.Main.工艺文件ToolStripMenuItem, "轴-02", "子程序", txt)
-        Dim doc As String = IO.File.ReadAllText(txt, Text.Encoding.Default)
-        Assert.Contains("子程序文件内容：" & vbCrLf & "G01 U-2 F300", doc)
+        Assert.Contains("子程序文件内容：" & vbCrLf & "G01 U-2 F300", IO.File.ReadAllText(txt, Text.Encoding.Default))
+        TestStart.Run(0, TestStart.Prg("G00 X40 Z2", "M30"))
+        Answer(TestStart.Main.工艺文件ToolStripMenuItem, "轴-02", "无子程序", txt)
+        Assert.Contains("《十一》数控子程序文件：无", IO.File.ReadAllText(txt, Text.Encoding.Default))
     End Sub
 End Class
