@@ -35,7 +35,7 @@ Public Class Line_GSK980New
         setFm0()
     End Sub
 
-    Private Sub setFm0()
+    Protected Sub setFm0()
         If mG_98 = "98" Then
             moveType.Fm0 = mF
         ElseIf mG_98 = "99" Then

@@ -107,7 +107,7 @@ Public Class line_HncNew
                     If strK <> "" Then mR = lookV(strK) Else If strG <> "" Then mR = 0
             End Select
             If Left(strF, 1) = "#" Or Left(strF, 1) = "[" Then
-                mF = lookV(strF)
+                mF = lookV(strF) : setFm0()
             End If
         End If
 

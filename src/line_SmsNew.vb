@@ -73,7 +73,7 @@ Public Class line_SmsNew
         End If
         ' CR=5 is parsed as C with the value "R=5".
         If Left(strC, 2) = "R=" Then mR = lookV(strC.Substring(2))
-        If Left(strF, 1) = "=" Or Left(strF, 1) = myCal_2010.vMark Then mF = lookV(strF)
+        If Left(strF, 1) = "=" Or Left(strF, 1) = myCal_2010.vMark Then mF = lookV(strF) : setFm0()
 
         If moveType.Dnow = moveType.Dnext And moveType.Lnow = moveType.Lnext Then
             Exit Sub

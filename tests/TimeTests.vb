@@ -3,8 +3,8 @@
 ''' </summary>
 Public Class TimeTests
 
-    Private Shared Function timeOf(ByVal program As String) As frmTime
-        TestStart.Open(0, program)
+    Private Shared Function timeOf(ByVal program As String, Optional ByVal ncType As Short = 0) As frmTime
+        TestStart.Open(ncType, program)
         Dim f As frmTime = Global.Elf2014.My.MyProject.Forms.frmTime
         f.Show()
         f.txtRapidV.Text = "6000"
@@ -30,5 +30,19 @@ Public Class TimeTests
 
         timeOf(TestStart.Prg("G99 S500 G00 X20 Z0", "G01 X20 Z-50 F0.2", "M30"))
         Assert.Equal(30 + rapid, frmTime.allTime, 2)
+    End Sub
+
+    ''' <summary>
+    ''' An F given by a variable (HNC F#1, Siemens F=R1) is the feed of its own block: 50 mm at
+    ''' F100 take 30 s after a first block at F300.
+    ''' </summary>
+    <Fact>
+    Public Sub FeedByAVariableHoldsForItsOwnBlock()
+        timeOf(TestStart.Prg("%0001", "G94 G00 X20 Z0", "G01 X20 Z-1 F300", "#1=100", "G01 X20 Z-51 F#1", "M30"), 2)
+        Dim hnc As Double = frmTime.allTime
+        timeOf(TestStart.Prg("G94 G00 X20 Z0", "G01 X20 Z-1 F300", "G01 X20 Z-51 F100", "M30"), 2)
+        Assert.Equal(frmTime.allTime, hnc, 2)
+        timeOf(TestStart.Prg("G94 G00 X20 Z0", "G01 X20 Z-1 F300", "R1=100", "G01 X20 Z-51 F=R1", "M30"), 3)
+        Assert.Equal(frmTime.allTime, hnc, 2)
     End Sub
 End Class
