@@ -132,6 +132,9 @@ Public Class Line_GSK980New
         ElseIf keyWord = "WHILE" Then
             Macro980TDb_Elf.DoWhile(cmdLine)
             Exit Sub
+        ElseIf Left(keyWord, 4) = "GOTO" Then
+            Macro980TDb_Elf.doGOTO(keyWord)
+            Exit Sub
         End If
         For L925 As Int16 = 0 To UBound(LineAr)
             If Left(LineAr(L925), 3) = "END" Then
@@ -266,7 +269,7 @@ Public Class Line_GSK980New
     End Sub
 
     Friend Overrides Sub setData()
-        keyWords = "IF WHILE"
+        keyWords = "IF WHILE GOTO"
     End Sub
 
     ''' <summary>

@@ -48,6 +48,12 @@ Public Class Gsk980Tests
     End Sub
 
     <Fact>
+    Public Sub GotoJumpsToItsNBlock()
+        TestStart.Run(0, TestStart.Prg("G00 X40 Z2", "GOTO20", "G00 X30", "N20 G00 Z10", "M30"))
+        TestStart.AssertEnd(40, 10)
+    End Sub
+
+    <Fact>
     Public Sub WhileLeavesAfterItsEndWhenFalse()
         TestStart.Run(0, TestStart.Prg("G00 X40 Z2", "#1=0", "WHILE [#1 LT 3] DO1", "G01 U-2 F300", "#1=#1+1",
             "END1", "G00 Z10", "M30"))
