@@ -136,7 +136,7 @@ Public Class line_SmsNew
     End Function
 
     ''' <summary>
-    ''' A number, or X=R1, XR1, X=R1+2: the R-parameter expression is worked out by MacroSmsNew.
+    ''' A number, or X=R1, X=R1+2: the R-parameter expression is worked out by MacroSmsNew.
     ''' </summary>
     Private Function lookV(ByVal strTmp As String) As Single
         If Left(strTmp, 1) = "=" Then strTmp = strTmp.Substring(1)
