@@ -80,7 +80,7 @@ Public Class frmMain
     End Sub
 
     ''' <summary>
-    ''' 设定毛坯：读入尺寸与Z零点，重画视图，刀具回参考点。
+    ''' 设定毛坯：读入尺寸、比例与Z零点，按比例重建刀具，重画视图，刀具回参考点。
     ''' </summary>
     Private Sub btnBlank_Click(sender As System.Object, e As System.EventArgs) Handles btnBlank.Click
         If Not IsNumeric(txtBD.Text) Or Not IsNumeric(txtBDin.Text) Or Not IsNumeric(txtBL.Text) _
@@ -89,6 +89,8 @@ Public Class frmMain
             Exit Sub
         End If
         bDn = txtBD.Text : bDn_in = txtBDin.Text : bLn = txtBL.Text : bLn_in = txtBLin.Text : per = txtPer.Text
+        ' The tool shapes are built at the scale per.
+        clstool1.main()
         setBlank()
     End Sub
 

@@ -85,7 +85,7 @@ Public Class MainWindowTests
     ''' <summary>
     ''' 设定毛坯 draws the blank with its bore, and a facing cut at Z0 leaves the blank left of the
     ''' chosen zero (工件右端面 60, 工件左端面 0, 右端面内2mm 58 mm from its left end) and cuts it right
-    ''' of it; a size that is not a number gives the message and keeps the blank.
+    ''' of it; a size that is not a number gives the message and keeps the blank; 比例 scales the tool too.
     ''' </summary>
     <Fact>
     Public Sub BlankTakesItsSizesBoreAndZeroAndRefusesANonNumber()
@@ -108,8 +108,15 @@ Public Class MainWindowTests
             m.btnBlank.PerformClick()
             Assert.Equal({"毛坯尺寸必须是数字！"}, TestStart.Boxes)
             Assert.Equal(40.0F, m.bDn)
+            ' Half the scale draws the tool at a quarter of its area.
+            m.txtBD.Text = "40"
+            m.btnBlank.PerformClick()
+            Dim tool As Integer = TestStart.RedPixels()
+            m.txtPer.Text = "1.5"
+            m.btnBlank.PerformClick()
+            Assert.InRange(TestStart.RedPixels(), tool \ 5, tool \ 3)
         Finally
-            m.txtBD.Text = "50" : m.txtBDin.Text = "0" : m.txtBL.Text = "100" : m.txtBLin.Text = "0" : m.cmbZero.SelectedIndex = 0
+            m.txtBD.Text = "50" : m.txtBDin.Text = "0" : m.txtBL.Text = "100" : m.txtBLin.Text = "0" : m.txtPer.Text = "3" : m.cmbZero.SelectedIndex = 0
             m.btnBlank.PerformClick()
         End Try
     End Sub

@@ -95,6 +95,18 @@ Public Module TestStart
         Assert.Empty(Boxes)
     End Sub
 
+    ''' <summary>The pixels of the view in the tools' red.</summary>
+    Public Function RedPixels() As Integer
+        Dim bmp As Bitmap = Main.PictureBox1.Image
+        Dim n As Integer = 0
+        For x As Integer = 0 To bmp.Width - 1
+            For y As Integer = 0 To bmp.Height - 1
+                If bmp.GetPixel(x, y).ToArgb() = Color.Red.ToArgb() Then n += 1
+            Next
+        Next
+        Return n
+    End Function
+
     ''' <summary>frmToolsType: choose a layout, then 选择刀具 (shows the picker and builds clstool1).</summary>
     Public Sub ChooseType(ByVal rb As Integer)
         Dim f = Global.Elf2014.My.MyProject.Forms.frmToolsType

@@ -94,25 +94,14 @@ Public Class ToolTests
             p.Show()
             p.ComboBox2.SelectedItem = "钻头" : p.ComboBox3.SelectedItem = "钻头" : p.ComboBox4.SelectedItem = "钻头"
             p.Button1.PerformClick()
-            Dim drawn As Integer = RedPixels()
+            Dim drawn As Integer = TestStart.RedPixels()
             TestStart.Main.Command3.PerformClick()      '刀具回参考点 draws them again on a new view
-            Assert.Equal(RedPixels(), drawn)
+            Assert.Equal(TestStart.RedPixels(), drawn)
         Finally
             ClsTool_a.selTools(1) = "60度螺纹刀" : ClsTool_a.selTools(2) = "外园切槽刀" : ClsTool_a.selTools(3) = "30度外螺纹刀"
             TestStart.BackToType0()
         End Try
     End Sub
-
-    Private Shared Function RedPixels() As Integer
-        Dim bmp As Bitmap = TestStart.Main.PictureBox1.Image
-        Dim n As Integer = 0
-        For x As Integer = 0 To bmp.Width - 1
-            For y As Integer = 0 To bmp.Height - 1
-                If bmp.GetPixel(x, y).ToArgb() = Color.Red.ToArgb() Then n += 1
-            Next
-        Next
-        Return n
-    End Function
 
     <Fact>
     Public Sub GangToolsMoveToTheSecondToolsOffsetAtT0202()
