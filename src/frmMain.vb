@@ -171,7 +171,8 @@ Public Class frmMain
             Exit Sub
         End If
         reset = False : resetMsg = False : Esp = False : EspMsg = False
-        endPrg = False : dataErr = False : m_Pause = False : lineAll.mS = 0 : ClsPrj.subPrgName = ""
+        endPrg = False : dataErr = False : lineAll.mS = 0 : ClsPrj.subPrgName = ""
+        m_Pause = False : 暂停ToolStripMenuItem.Checked = False
         Line_GSK980New.G7X = 0 : Line_GSK980New.isG70 = False : Line_GSK980New.M98 = False
         Command4.BackColor = SystemColors.Control
         clsRunPrg1 = New ClsRunPrg(frmPrg1.prgFileName)

@@ -153,6 +153,11 @@ Public Class GeometryTests
         ' Held on the way from the reference point (Z50) to Z-30.
         Assert.InRange(held(0), -29.0F, 49.0F)
         TestStart.AssertEnd(50, -30)
+        ' A pause still on when a run begins (left by an emergency stop) is cleared, its tick too.
+        TestStart.Main.暂停ToolStripMenuItem.PerformClick()
+        TestStart.Run(0, TestStart.Prg("G00 X50 Z2", "M30"))
+        Assert.False(TestStart.Main.暂停ToolStripMenuItem.Checked)
+        TestStart.AssertEnd(50, 2)
     End Sub
 
     ' The pocket contour: X30 to Z-5, down to X20 at Z-10, Z-15, back up to X30 at Z-20, Z-25, X50.
