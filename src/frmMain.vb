@@ -173,7 +173,7 @@ Public Class frmMain
         reset = False : resetMsg = False : Esp = False : EspMsg = False
         endPrg = False : dataErr = False : lineAll.mS = 0 : ClsPrj.subPrgName = ""
         m_Pause = False : 暂停ToolStripMenuItem.Checked = False
-        Line_GSK980New.G7X = 0 : Line_GSK980New.isG70 = False : Line_GSK980New.M98 = False
+        Line_GSK980New.G7X = 0 : Line_GSK980New.isG70 = False : Line_GSK980New.M98 = False : ClsG71.outG71 = False : ClsG71.outG72 = False
         Command4.BackColor = SystemColors.Control
         clsRunPrg1 = New ClsRunPrg(frmPrg1.prgFileName)
         running = True

@@ -33,6 +33,19 @@ Public Class Gsk980Tests
     End Sub
 
     <Fact>
+    Public Sub FanucRoughsAgainAfterARunThatStoppedBeforeG70()
+        ' A run stopped between G71 and G70 leaves outG71 set; the next run still makes the same moves.
+        Dim program As String = TestStart.Prg("G98 G00 X42 Z2", "G71 U1 R0.5 F300", "G71 P10 Q20 U0 W0",
+            "N10 G00 X30", "G01 Z-10", "N20 X42", "G70 P10 Q20", "M30")
+        ClsG71.outG71 = False
+        TimeTests.timeOf(program, 4)
+        Dim fresh As Long = frmTime.GTimes
+        ClsG71.outG71 = True
+        TimeTests.timeOf(program, 4)
+        Assert.Equal(fresh, frmTime.GTimes)
+    End Sub
+
+    <Fact>
     Public Sub M98RunsTheSubprogramPTimesThenReturns()
         TestStart.Run(0, TestStart.Prg("G00 X40 Z2", "M98 P20010", "G00 Z10", "M30"),
             New Dictionary(Of String, String) From {{"O0010.CNC", TestStart.Prg("G01 U-2 F300", "M99")}})

@@ -3,7 +3,7 @@
 ''' </summary>
 Public Class TimeTests
 
-    Private Shared Function timeOf(ByVal program As String, Optional ByVal ncType As Short = 0) As frmTime
+    Friend Shared Function timeOf(ByVal program As String, Optional ByVal ncType As Short = 0) As frmTime
         TestStart.Open(ncType, program)
         Dim f As frmTime = Global.Elf2014.My.MyProject.Forms.frmTime
         f.Show()
