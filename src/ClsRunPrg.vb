@@ -33,8 +33,9 @@ Public Class ClsRunPrg
             ' Splits on CR+LF only, so a file with bare LF line ends becomes one single line.
             prgLns = Split(prgLines, vbCrLf)
             Me.isRunning = True
+            Dim g98 As String = lineAll.mG_98, f0 As Single = lineAll.mF
             ' Cases 5, 6, 7 and any other value use the GSK980 interpreter. Cases 3 and 4 start in
-            ' G99 with feed 0.15; all the others start in G98.
+            ' G99 with feed 0.15; all the others start in G98. A subprogram goes on in its caller's.
             Select Case My.Settings.ncType
 
                 Case 0
@@ -82,6 +83,7 @@ Public Class ClsRunPrg
                     ln = New Line_GSK980New
                     lineAll.mG_98 = "98"
             End Select
+            If Line_GSK980New.M98 Then lineAll.mG_98 = g98 : lineAll.mF = f0
 
             frmMain.Focus()
 

@@ -3,8 +3,8 @@
 ''' </summary>
 Public Class TimeTests
 
-    Friend Shared Function timeOf(ByVal program As String, Optional ByVal ncType As Short = 0) As frmTime
-        TestStart.Open(ncType, program)
+    Friend Shared Function timeOf(ByVal program As String, Optional ByVal ncType As Short = 0, Optional ByVal subFiles As Dictionary(Of String, String) = Nothing) As frmTime
+        TestStart.Open(ncType, program, subFiles)
         Dim f As frmTime = Global.Elf2014.My.MyProject.Forms.frmTime
         f.Show()
         f.txtRapidV.Text = "6000"
@@ -44,5 +44,21 @@ Public Class TimeTests
         Assert.Equal(frmTime.allTime, hnc, 2)
         timeOf(TestStart.Prg("G94 G00 X20 Z0", "G01 X20 Z-1 F300", "R1=100", "G01 X20 Z-51 F=R1", "M30"), 3)
         Assert.Equal(frmTime.allTime, hnc, 2)
+    End Sub
+
+    ''' <summary>
+    ''' A subprogram goes on in its caller's feed mode and feed: 50 mm at F0.2 mm/rev and S500
+    ''' (GSK980) or at F100 mm/min (Siemens) take as long in a subprogram as in the main program.
+    ''' </summary>
+    <Fact>
+    Public Sub SubprogramGoesOnInItsCallersFeed()
+        Dim subs As New Dictionary(Of String, String) From {{"O1001.CNC", TestStart.Prg("G01 X20 Z-51", "M99")},
+            {"L10.SPF", TestStart.Prg("G01 X20 Z-51", "M17")}}
+        timeOf(TestStart.Prg("G99 S500 G00 X20 Z0", "G01 X20 Z-1 F0.2", "G01 X20 Z-51", "M30"))
+        Dim direct As Double = frmTime.allTime
+        timeOf(TestStart.Prg("G99 S500 G00 X20 Z0", "G01 X20 Z-1 F0.2", "M98 P1001", "M30"), 0, subs)
+        Assert.Equal(direct, frmTime.allTime, 2)
+        timeOf(TestStart.Prg("G94 G00 X20 Z0", "G01 X20 Z-1 F100", "L10", "M30"), 3, subs)
+        Assert.Equal(direct, frmTime.allTime, 2)
     End Sub
 End Class
