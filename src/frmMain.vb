@@ -313,7 +313,7 @@ Public Class frmMain
         showBlankData()
         cmbZero.SelectedIndex = Math.Max(ClsPrj.ZZeroType - 1, 0)
         setBlank()
-        frmPrg1.openFile(ClsPrj.prgName)
+        If ClsPrj.prgName <> "" Then frmPrg1.openFile(ClsPrj.prgName)
     End Sub
 
     ''' <summary>

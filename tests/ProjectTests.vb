@@ -43,6 +43,25 @@ Public Class ProjectTests
     End Sub
 
     ''' <summary>
+    ''' A project saved before any program was open keeps the open program when it is opened.
+    ''' </summary>
+    <Fact>
+    Public Sub ProjectSavedWithoutAProgramOpensItsBlank()
+        Dim prg As String = TestStart.Open(0, "G00 X30 Z2" & vbCrLf & "M30")
+        Dim prj As String = IO.Path.ChangeExtension(prg, ".prj")
+        TestStart.Main.frmPrg1.prgFileName = ""
+        setBlank("60", "120", 0)
+        ClsPrj.prjName = prj
+        ClsPrj.readData()
+        ClsPrj.saveFile()
+        TestStart.Main.frmPrg1.prgFileName = prg
+        setBlank("40", "80", 0)
+        TestStart.Main.openProject(prj)
+        Assert.Equal(60.0F, TestStart.Main.bDn)
+        Assert.Equal(prg, TestStart.Main.frmPrg1.prgFileName)
+    End Sub
+
+    ''' <summary>
     ''' Answers the dialogs that the menu command opens, in turn: an input box gets the next text in
     ''' its text box, a file dialog in its file name box; then OK / Save.
     ''' </summary>
