@@ -99,7 +99,15 @@ Public Class line_SmsNew
     End Sub
 
     ''' <summary>
-    ''' M17 or RET: the subprogram's run goes past its last line.
+    ''' In a subprogram M2 (M02, M30) ends the subprogram, as M17 does, and not the program.
+    ''' </summary>
+    Public Overrides Sub doCmdLine()
+        MyBase.doCmdLine()
+        If endPrg And M98 Then endPrg = False : endSub()
+    End Sub
+
+    ''' <summary>
+    ''' M17, RET or M2: the subprogram's run goes past its last line.
     ''' </summary>
     Private Sub endSub()
         If M98 Then frmMain.clsRunPrg_sub.runNumber = UBound(frmMain.clsRunPrg_sub.prgLns)

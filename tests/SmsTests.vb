@@ -77,4 +77,15 @@ Public Class SmsTests
         TestStart.Open(3, TestStart.Prg("SUBA", "G200 X30", "M30"))
         Assert.Contains("（程序有错误）", TestStart.Main.frmPrg1.Text)
     End Sub
+
+    ''' <summary>
+    ''' A subprogram that ends in M2 returns to its caller, each of its P passes, as with M17.
+    ''' </summary>
+    <Fact>
+    Public Sub SubprogramEndingInM2ReturnsToTheCaller()
+        Dim subs As New Dictionary(Of String, String)
+        subs("L10.SPF") = "G91 G01 X-2 F0.2" & vbCrLf & "G90" & vbCrLf & "M2"
+        RunSms(TestStart.Prg("G00 X40 Z2", "L10 P2", "G00 Z10", "M30"), subs)
+        TestStart.AssertEnd(36, 10)
+    End Sub
 End Class
