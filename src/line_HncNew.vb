@@ -149,6 +149,8 @@ Public Class line_HncNew
 
         Select Case GOther
             Case "28"
+                ' Under G91 the intermediate point is an increment from here.
+                If isG91 Then strU = strX : strW = strZ : strX = "" : strZ = ""
                 doG28()
             Case "50"
                 doG50()

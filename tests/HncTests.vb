@@ -48,4 +48,15 @@ Public Class HncTests
             "G90 G00 X[#1*10]", "M30"}))
         TestStart.AssertEnd(30, -4)
     End Sub
+
+    ''' <summary>
+    ''' Under G91, G28 X0 Z0 goes to the reference point straight from where the tool is.
+    ''' </summary>
+    <Fact>
+    Public Sub G28UnderG91GoesStraightToTheReferencePoint()
+        TimeTests.timeOf(TestStart.Prg("%0001", "G00 X40 Z2", "G28", "M30"), 2)
+        Dim direct As Double = frmTime.allTime
+        TimeTests.timeOf(TestStart.Prg("%0001", "G00 X40 Z2", "G91 G28 X0 Z0", "G90", "M30"), 2)
+        Assert.Equal(direct, frmTime.allTime, 2)
+    End Sub
 End Class
