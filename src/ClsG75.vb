@@ -97,7 +97,7 @@ Public Class ClsG75
     Overridable Sub G75Data()
         Dim prgLns() As String = Split(frmMain.clsRunPrg1.prgLns(frmMain.clsRunPrg1.runNumber + 1), " ")
         If Line_GSK980New.M98 Then
-            prgLns = Split(frmMain.clsRunPrg_sub.prgLns(frmMain.clsRunPrg1.runNumber + 1), " ")
+            prgLns = Split(frmMain.clsRunPrg_sub.prgLns(frmMain.clsRunPrg_sub.runNumber + 1), " ")
         End If
 
         D0 = Dnow
