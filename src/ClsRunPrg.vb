@@ -35,7 +35,7 @@ Public Class ClsRunPrg
             Me.isRunning = True
             Dim g98 As String = lineAll.mG_98, f0 As Single = lineAll.mF
             ' Cases 5, 6, 7 and any other value use the GSK980 interpreter. Cases 3 and 4 start in
-            ' G99 with feed 0.15; all the others start in G98. A subprogram goes on in its caller's.
+            ' G99 with feed 0.15; all the others start in G98. A subprogram keeps its caller's mode and feed.
             Select Case My.Settings.ncType
 
                 Case 0
