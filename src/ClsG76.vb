@@ -89,7 +89,7 @@ Public Class ClsG76
             If ii > 1 And skipoff = False Then
                 ' Once the square-root increment falls below 2 * CutMin, every later pass steps by
                 ' 2 * CutMin. skipoff never turns back off.
-                If firstCut * Math.Sqrt(ii) - firstCut * Math.Sqrt(ii - 1) < CutMin * 2 Then
+                If Math.Abs(firstCut * Math.Sqrt(ii) - firstCut * Math.Sqrt(ii - 1)) < Math.Abs(CutMin * 2) Then
                     skipoff = True
                 End If
             End If

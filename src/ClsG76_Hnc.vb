@@ -59,7 +59,7 @@ Public Class ClsG76_Hnc
         Dim skipoff As Boolean
         Do
             If ii > 1 And skipoff = False Then
-                If firstCut * Math.Sqrt(ii) - firstCut * Math.Sqrt(ii - 1) < CutMin * 2 Then
+                If Math.Abs(firstCut * Math.Sqrt(ii) - firstCut * Math.Sqrt(ii - 1)) < Math.Abs(CutMin * 2) Then
                     skipoff = True
                 End If
             End If

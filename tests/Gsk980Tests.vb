@@ -23,6 +23,15 @@ Public Class Gsk980Tests
         Assert.Equal({"车螺纹必须有适当的主轴转速。"}, TestStart.Boxes)
     End Sub
 
+    ''' <summary>An inside thread takes the passes of the same thread cut outside.</summary>
+    <Fact>
+    Public Sub G76CutsAnInsideThreadInTheOutsidePasses()
+        TimeTests.timeOf(TestStart.Prg("G98 M03 S500 G00 X42 Z2", "G76 P010060 Q100 R0.1", "G76 X38 Z-8 P1000 Q500 F2", "M30"))
+        Dim outside As Long = frmTime.GTimes
+        TimeTests.timeOf(TestStart.Prg("G98 M03 S500 G00 X30 Z2", "G76 P010060 Q100 R0.1", "G76 X34 Z-8 P1000 Q500 F2", "M30"))
+        Assert.Equal(outside, frmTime.GTimes)
+    End Sub
+
     <Fact>
     Public Sub FanucRoughsFinishesAndJumpsOnIf()
         ' If the jump failed, the program would end at the first M30, at the G70 start point.

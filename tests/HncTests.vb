@@ -26,6 +26,15 @@ Public Class HncTests
         TestStart.AssertEnd(47, 0)
     End Sub
 
+    ''' <summary>An inside G76 thread takes the passes of the same thread cut outside.</summary>
+    <Fact>
+    Public Sub G76CutsAnInsideThreadInTheOutsidePasses()
+        TimeTests.timeOf(TestStart.Prg("%0001", "M03 S500 G00 X42 Z2", "G76 C1 X38 Z-8 K1 U0.1 V0.1 Q0.5 F2", "M30"), 2)
+        Dim outside As Long = frmTime.GTimes
+        TimeTests.timeOf(TestStart.Prg("%0001", "M03 S500 G00 X30 Z2", "G76 C1 X34 Z-8 K1 U0.1 V0.1 Q0.5 F2", "M30"), 2)
+        Assert.Equal(outside, frmTime.GTimes)
+    End Sub
+
     ''' <summary>
     ''' A true IF runs its branch and jumps from ELSE to ENDIF; a false one goes to the line after ELSE.
     ''' </summary>
