@@ -81,10 +81,12 @@ Public Class ClsG76_Sms : Inherits ClsG76
             ' After a reset, G7X is cleared and the cycle stops without retracting.
             If reset Then Line_GSK980New.G7X = 0 : Exit Sub
 
+            ' The retract clears the larger (outside) or smaller (inside) of the two diameters, so the
+            ' return to L0 stays clear of a taper.
             If inSide Then
-                moveType.Dnext = hzV(102) - 2
+                moveType.Dnext = Min(dOne, dTwo) - 2
             Else
-                moveType.Dnext = hzV(102) + 2
+                moveType.Dnext = Max(dOne, dTwo) + 2
             End If
 
             moveType.mvType = 0
