@@ -46,7 +46,7 @@ Public Class ClsG75
 
         Next
         ' Lnext holds the last pass's Z. In the example above, this adds the plunge at -10.
-        If Lnext <> L2 Then
+        If Lnext <> L2 And Not reset Then
             mvType = "00"
 
             Dnext = D0
@@ -77,7 +77,7 @@ Public Class ClsG75
             End If
 
         End If
-        ' Catches a reset raised in the main loop when the extra plunge was skipped.
+        ' Catches a reset raised in the main loop, which skips the extra plunge.
         If reset Then
             Line_GSK980New.G7X = 0
             Exit Sub
