@@ -102,7 +102,8 @@ Public Class ClsG75
 
         D0 = Dnow
         L0 = Lnow
-
+        ' A missing Z grooves at the current Z only.
+        L2 = L0
 
         For i As Short = 0 To UBound(prgLns)
             Dim v As String = prgLns(i).Substring(1)
@@ -129,9 +130,7 @@ Public Class ClsG75
                     End If
             End Select
         Next
-        ' A missing Z grooves at the current Z only. A missing Q becomes 1 so the step is never 0,
-        ' since a zero step would never end the loop.
-        If L2 = 0 Then L2 = L0
+        ' A missing Q becomes 1 so the step is never 0, since a zero step would never end the loop.
         If Q2 = 0 Then Q2 = 1
     End Sub
 

@@ -72,6 +72,15 @@ Public Class Gsk980Tests
         Assert.Equal(direct, frmTime.allTime, 2)
     End Sub
 
+    ''' <summary>An explicit Z0 ends the groove at Z0.</summary>
+    <Fact>
+    Public Sub G75GroovesToAnExplicitZ0()
+        TimeTests.timeOf(TestStart.Prg("G98 G00 X42 Z2", "G75 R0.5", "G75 X30 Z0 P2000 Q3000 F300", "M30"))
+        Dim groove As Double = frmTime.allTime
+        TimeTests.timeOf(TestStart.Prg("G98 G00 X42 Z2", "G01 X30 F300", "G00 X42", "G00 Z0", "G01 X30", "G00 X42", "G00 Z2", "M30"))
+        Assert.Equal(frmTime.allTime, groove, 2)
+    End Sub
+
     <Fact>
     Public Sub G65JumpsWhileItsConditionHolds()
         ' #100 counts 0, 1, 2: three passes of N20, then H84 (jump if less) falls through.
