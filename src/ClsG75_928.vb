@@ -1,8 +1,8 @@
 Public Class ClsG75_928
     Inherits ClsG75
     ''' <summary>
-    ''' Reads the current line, not the next one, with no subprogram branch. Missing Z or E get no
-    ''' default here.
+    ''' Reads the current line, not the next one, with no subprogram branch. A missing Z gets no
+    ''' default here, and a missing E only where the zero step would never end the loop.
     ''' </summary>
     Public Overrides Sub G75Data()
         Dim prgLns() As String = Split(frmMain.clsRunPrg1.prgLns(frmMain.clsRunPrg1.runNumber), " ")
@@ -31,5 +31,8 @@ Public Class ClsG75_928
                     End If
             End Select
         Next
+        ' Without E the loop is skipped and one plunge is cut at Z, but only for a Z below the start;
+        ' elsewhere a zero step never ends the loop, and a step of 1 gives the same single plunge.
+        If Q2 = 0 And L2 >= L0 Then Q2 = 1
     End Sub
 End Class

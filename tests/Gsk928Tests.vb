@@ -15,6 +15,15 @@ Public Class Gsk928Tests
         TestStart.AssertEnd(60, 10)
     End Sub
 
+    ''' <summary>A G75 without E to the current Z plunges once there (the run used to never end).</summary>
+    <Fact>
+    Public Sub G75WithoutEToTheCurrentZPlungesOnce()
+        TimeTests.timeOf(String.Join(vbCrLf, "G00 X42 Z-12", "G75 X30 Z-12 F300", "M02"), 1)
+        Dim groove As Double = frmTime.allTime
+        TimeTests.timeOf(String.Join(vbCrLf, "G00 X42 Z-12", "G01 X30 F300", "G00 X42", "M02"), 1)
+        Assert.Equal(frmTime.allTime, groove, 2)
+    End Sub
+
     <Fact>
     Public Sub Gsk928TEaRoughsFinishesAndJumpsOnIf()
         ' If the jump failed, the program would end at the first M02, at the G710 start point.
