@@ -81,7 +81,7 @@ Public Class ClsFmtAll
     End Function
 
     Public Function doSpace1(ByRef fstr As String) As String    'For V2,不加空格
-        Dim letr As String = "", letrIn As Boolean, i As Int16
+        Dim letr As String = "", letrIn As Boolean, i As Integer
         For i = 0 To fstr.Length - 1
             If fstr(i) <> " " Then
                 letr = letr & fstr(i)
@@ -117,8 +117,8 @@ Public Class ClsFmtAll
                         Larr(clineCounter) = Larr(clineCounter) & Mid(arr(i2), i3, 1)
                     End If
                 Next
-                Larr(clineCounter) = Larr(clineCounter) & Right(arr(i2), 1)         '加入最后一个字符
-                If Right(arr(i2), 1) = ";" AndAlso Right(arr(i2), 2) <> " ;" Then Larr(clineCounter) = Left(arr(i2), arr(i2).Length - 1) & " ;"
+                If arr(i2).Length > 2 Then Larr(clineCounter) = Larr(clineCounter) & Right(arr(i2), 1) '加入最后一个字符
+                If Right(arr(i2), 1) = ";" AndAlso Right(arr(i2), 2) <> " ;" Then Larr(clineCounter) = Left(Larr(clineCounter), Larr(clineCounter).Length - 1) & " ;"
             End If
         Next
         Dim s As String = "", s2 As String

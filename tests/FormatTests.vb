@@ -29,6 +29,9 @@ Public Class FormatTests
         ' Every opened program passes here: one of over 32767 characters must not overflow.
         Dim longPrg As String = String.Join(vbCrLf, Enumerable.Repeat("G1X20Z-5F0.1", 3000))
         Assert.Equal(String.Join(vbCrLf, Enumerable.Repeat("G1 X20 Z-5 F0.1", 3000)), New ClsFmt980(longPrg).main())
+        ' doSpace1, which packs the lines, had the same three faults.
+        Assert.Equal(TestStart.Prg("G1 X2 Z3", "M5", "G0 X#1 Z[#2+1] ;"), f.doSpace1(TestStart.Prg("G1X2Z3", "", "M5", "G0X#1Z[#2+1];")))
+        Assert.Equal(String.Join(vbCrLf, Enumerable.Repeat("G1 X20 Z-5 F0.1", 3000)), f.doSpace1(longPrg))
     End Sub
 
     <Fact>
