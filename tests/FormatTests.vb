@@ -37,7 +37,8 @@ Public Class FormatTests
     <Fact>
     Public Sub MacroWordsAreSpacedAndSignsJoinedForEachController()
         ' Both words of WHILE .. DO and IF .. GOTO are spaced; IF inside ENDIF and LE inside WHILE
-        ' are left alone; Siemens and GSK928TEa compare with signs. A Siemens label is no error.
+        ' are left alone; Siemens and GSK928TEa compare with signs, not in the line after an if. A
+        ' Siemens label is no error.
         TestStart.Begin()
         TestStart.Boxes.Clear()
         Assert.Equal(TestStart.Prg("WHILE [#1 LT 10] DO 1", "#3=#3+1", "IF [#1 GT #2] THEN #3=5"),
@@ -46,8 +47,8 @@ Public Class FormatTests
             New ClsFmtHnc(TestStart.Prg("IF[#1EQ1]", "ELSE", "ENDIF", "N10 WHILE [#1 LE 5]", "ENDW")).main())
         Assert.Equal(TestStart.Prg("MA1:", "IF R1 >= 10 GOTOB MA1", "R1=R1+1", "G1 X20 Z-5"),
             New ClsFmtSms(TestStart.Prg("MA1:", "IF R1>=10 GOTOB MA1", "R1 = R1 + 1", "G1X20Z-5")).main())
-        Assert.Equal(TestStart.Prg("if (r1 > 5) then P20", "r2=r1+1000"),
-            New ClsFmt928TEa(TestStart.Prg("if (r1>5) then P20", "r2=r1+1000")).main())
+        Assert.Equal(TestStart.Prg("if (r1 > 5) then P20", "r102=r1+1000"),
+            New ClsFmt928TEa(TestStart.Prg("if (r1>5) then P20", "r102=r1+1000")).main())
         Assert.Empty(TestStart.Boxes)
     End Sub
 
