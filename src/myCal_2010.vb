@@ -54,11 +54,11 @@ Friend Class myCal_2010
             End If
             If Strings.Left(strFml(iSub), 2) = "-" & vMark Then
                 i = CInt(Strings.Right(strFml(iSub), strFml(iSub).Length - 2))
-                strFml(iSub) = "-" & hzV(i)
+                strFml(iSub) = -hzV(i)
             End If
             If Strings.Left(strFml(iSub), 3) = "- " & vMark Then
                 i = CInt(Strings.Right(strFml(iSub), strFml(iSub).Length - 3))
-                strFml(iSub) = "-" & hzV(i)
+                strFml(iSub) = -hzV(i)
             End If
         Next
         For Each a In strFml
@@ -331,10 +331,10 @@ NextE:
         For j = 1 To Len(Rstr)
             If Mid(Rstr, j, 1) = "+" Or Mid(Rstr, j, 1) = "-" Or Mid(Rstr, j, 1) = "*" Or Mid(Rstr, j, 1) = "/" Then
                 If j > 1 Then
-                    ' A minus right after "(", "*" or "/" stays attached to the next number so
-                    ' it is read as a sign, not an operator. For example, "3*-2" becomes "3 *
+                    ' A minus right after "[", "(", "*" or "/" stays attached to the next number
+                    ' so it is read as a sign, not an operator. For example, "3*-2" becomes "3 *
                     ' -2", not "3 *  - 2".
-                    If Mid(Rstr, j, 1) = "-" And (Mid(Rstr, j - 1, 1) = "(" Or Mid(Rstr, j - 1, 1) = "*" Or Mid(Rstr, j - 1, 1) = "/") Then
+                    If Mid(Rstr, j, 1) = "-" And (Mid(Rstr, j - 1, 1) = "[" Or Mid(Rstr, j - 1, 1) = "(" Or Mid(Rstr, j - 1, 1) = "*" Or Mid(Rstr, j - 1, 1) = "/") Then
                         Sstr = Sstr & Mid(Rstr, j, 1)
                     Else
                         Sstr = Sstr & " " & Mid(Rstr, j, 1) & " "
@@ -363,7 +363,7 @@ NextE:
     ''' "[1+2]" becomes "1+2", but "[1]*[2]" is returned unchanged.
     ''' </summary>
     Public Shared Function offOutGH(ByVal strfml As String) As String
-        Dim q(1) As Boolean
+        Dim q(strfml.Length) As Boolean
         Dim i As Short = 0, j As Short
         Dim a As String
         For j = 2 To strfml.Length - 1

@@ -26,6 +26,16 @@ Public Class CalcTests
     End Sub
 
     <Fact>
+    Public Sub SignAfterBracketNegatedNegativeVariableAndDeepBrackets()
+        ' A minus after "[" left an empty token, "-#3" of a negative #3 gave "--3", and three
+        ' bracket levels inside the outer pair ran past offOutGH's two slots.
+        Assert.Equal(4.0, calc("[-2+3]*4"), 4)
+        hzV(3) = -3
+        Assert.Equal(6.0, calc("2*-#3"), 4)
+        Assert.Equal(10.0, calc("[[[[1+1]*2]+1]*2]"), 4)
+    End Sub
+
+    <Fact>
     Public Sub ZeroDivisorAndUnpairedBracketAreReported()
         TestStart.Boxes.Clear()
         calc("4/0")
