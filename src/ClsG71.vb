@@ -187,9 +187,9 @@ Public Class ClsG71
         Next
     End Function
     Public Overridable Function calZ(ByVal y As Single) As Single
-        ' A diameter beyond the last contour point gets that point's length plus W2.
+        ' A diameter beyond the last contour point gets that point's length; the caller adds W2.
         If (y < G71Data_1(UBound(G71Data_1)).Dn And Inside) Or (y > G71Data_1(UBound(G71Data_1)).Dn And Not Inside) Then
-            calZ = G71Data_1(UBound(G71Data_1)).Ln + W2
+            calZ = G71Data_1(UBound(G71Data_1)).Ln
             Exit Function
         End If
         For [IN] As Short = 1 To UBound(G71Data_1)

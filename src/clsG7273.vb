@@ -58,7 +58,7 @@ Public Class ClsG72
     Function calD(ByVal L As Single) As Single
 
         If L > G71Data_1(UBound(G71Data_1)).Ln Then
-            calD = G71Data_1(UBound(G71Data_1)).Dn + W2
+            calD = G71Data_1(UBound(G71Data_1)).Dn
             Exit Function
         End If
 

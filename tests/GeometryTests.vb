@@ -215,4 +215,22 @@ Public Class GeometryTests
         Assert.Contains(pts, Function(p) Math.Abs(p.Y + 5) < 0.01 And p.X < 21.5)
         Assert.Contains(pts, Function(p) Math.Abs(p.Y + 15) < 0.01 And p.X < 41.5)
     End Sub
+
+    ''' <summary>
+    ''' Fanuc 0i G71 and G72 (ClsG71, ClsG72): a pass beyond the contour's last point stops at that
+    ''' point plus the allowance of its own axis, as the other passes do.
+    ''' </summary>
+    <Fact>
+    Public Sub FanucPassesBeyondTheLastContourPointKeepTheirAllowance()
+        ' G71 to the last point X42 Z-10 with W0.2: the pass at D46 ends at Z-9.8.
+        Dim pts = Traced(4, TestStart.Prg("G98 G00 X50 Z2", "G71 U2 R0.5 F300", "G71 P10 Q20 U0.4 W0.2",
+            "N10 G00 X30", "G01 Z-10", "N20 X42", "M30"))
+        TestStart.AssertEnd(50, 2)
+        Assert.True(Has(pts, 46, -9.79F, -9.81F))
+        ' G72 to the last point X30 Z0 with U0.4: the pass at Z1 goes in to D30.4.
+        pts = Traced(4, TestStart.Prg("G98 G00 X50 Z2", "G72 W1 R0.5 F300", "G72 P10 Q20 U0.4 W0.2",
+            "N10 G00 Z-5", "G01 X30", "N20 Z0", "M30"))
+        TestStart.AssertEnd(50, 2)
+        Assert.True(Has(pts, 30.4F, 1.5F, 1.0F))
+    End Sub
 End Class
