@@ -114,6 +114,7 @@ Public Class ClsG73
         If U1 > 0 Then Inside = False Else Inside = True
 
         moveType.mvType = 0 : moveType.Dnext = D0 + 2 * U1 : moveType.Lnext = L0 + W1
+        moveType.main()
 
         ' With U1=3 and R1=3, the diameter offset shrinks 4, 2, 0 (plus U2) over the passes.
         A = U1 / R1 : B = W1 / R1

@@ -233,4 +233,13 @@ Public Class GeometryTests
         TestStart.AssertEnd(50, 2)
         Assert.True(Has(pts, 30.4F, 1.5F, 1.0F))
     End Sub
+
+    ''' <summary>G73 first goes to its start point moved by U (a side) and W, then runs the contour R times.</summary>
+    <Fact>
+    Public Sub FanucG73GoesToItsOffsetStartPointFirst()
+        Dim pts = Traced(4, TestStart.Prg("G98 G00 X50 Z2", "G73 U2 W1 R2 F300", "G73 P10 Q20 U0 W0",
+            "N10 G00 X30", "N20 G01 Z-10", "M30"))
+        TestStart.AssertEnd(50, 2)
+        Assert.Contains(pts, Function(p) Math.Abs(p.X - 54) < 0.05 And Math.Abs(p.Y - 3) < 0.05)
+    End Sub
 End Class
