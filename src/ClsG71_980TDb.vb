@@ -254,8 +254,7 @@ Public Class ClsG71_Hnc
                 Case "Z"
                     W2 = num
                 Case "R"
-                    ' CInt rounds R to a whole number.
-                    R1 = CInt(num)
+                    R1 = num
                 Case "P"
                     Pn = "N" + num
                 Case "Q"

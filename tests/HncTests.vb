@@ -36,6 +36,20 @@ Public Class HncTests
     End Sub
 
     ''' <summary>
+    ''' G71's R is the retract after each pass in mm, fractions too: R0.5 adds half the time R1 adds.
+    ''' </summary>
+    <Fact>
+    Public Sub G71RetractsByAFractionalR()
+        Dim t(2) As Double
+        For i As Integer = 0 To 2
+            TimeTests.timeOf(TestStart.Prg("%0001", "G94 G00 X50 Z2", "G71 U2 R" & {"0", "0.5", "1"}(i) & " P10 Q20 X0.4 Z0.1 F100",
+                "N10 G00 X30", "G01 Z-10", "N20 X50", "M30"), 2)
+            t(i) = frmTime.allTime
+        Next
+        Assert.Equal((t(0) + t(2)) / 2, t(1), 2)
+    End Sub
+
+    ''' <summary>
     ''' A true IF runs its branch and jumps from ELSE to ENDIF; a false one goes to the line after ELSE.
     ''' </summary>
     <Theory>
