@@ -122,9 +122,9 @@ Public Class ClsG71_Sms
             frmMain.clsRunPrg_sub = New ClsRunPrg(sourceFile_G71)
             ClsPrj.subPrgName = sourceFile_G71
 
-            ' Lines are split on CRLF only. If the text ends with CRLF, the last element is empty
-            ' and the end-code check below drops nothing.
-            Dim lines() As String = (Split(frmMain.clsRunPrg_sub.prgLines, vbCrLf))
+            ' Lines are split on CRLF only, after the line breaks at the end of the text are
+            ' dropped, so the last element is the last line.
+            Dim lines() As String = (Split(frmMain.clsRunPrg_sub.prgLines.TrimEnd(ControlChars.Cr, ControlChars.Lf), vbCrLf))
 
             ReDim G71Data_1(UBound(lines))
             G71Data_1(0).Ln = Lnow

@@ -64,6 +64,17 @@ Public Class SmsTests
     End Sub
 
     ''' <summary>
+    ''' LCYC95 reads a contour file that ends with a line break as one without.
+    ''' </summary>
+    <Fact>
+    Public Sub Lcyc95ReadsItsContourFile()
+        Dim prg As String = TestStart.Prg("G00 X52 Z2", "_CNAME=""KONTUR""",
+            "R105=9 R106=0.2 R108=1 R109=0 R110=1 R111=0.3 R112=0.1", "LCYC95", "M30")
+        RunSms(prg, New Dictionary(Of String, String) From {{"KONTUR.SPF", Kontur & vbCrLf}})
+        TestStart.AssertEnd(52, 2)
+    End Sub
+
+    ''' <summary>
     ''' A subprogram called by its name (SUBA.SPF beside the program) passes the check on opening and
     ''' runs; a wrong G code on a program with such a call is still an error.
     ''' </summary>
