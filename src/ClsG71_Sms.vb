@@ -18,6 +18,7 @@ Public Class ClsG71_Sms
 
         ' Must run first, since G71_2010 and runG70 both read the G71Data_1 that it fills.
         getData()
+        If reset Then Exit Sub
 
         U1 = hzV(108)  'R
         R1 = hzV(110)  '轮廓精加工余量
@@ -108,8 +109,8 @@ Public Class ClsG71_Sms
     End Sub
     ''' <summary>
     ''' Loads &lt;main program folder&gt;\&lt;cName&gt;.SPF and parses one G71Data_1 entry per line.
-    ''' Errors are shown in a message box and not rethrown, so main carries on with whatever
-    ''' G71Data_1 holds.
+    ''' An error (a missing file, say) is shown in a message box and stops the run (frmMain.ext), so
+    ''' main makes no pass from the contour of an earlier cycle.
     ''' </summary>
     Sub getData()
         Try
@@ -163,6 +164,7 @@ Public Class ClsG71_Sms
         Catch ex As Exception
             Dim errStr As String = ex.Message.ToString
             MsgBox(errStr)
+            frmMain.ext()
         End Try
     End Sub
     ''' <summary>

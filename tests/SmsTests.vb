@@ -64,14 +64,18 @@ Public Class SmsTests
     End Sub
 
     ''' <summary>
-    ''' LCYC95 reads a contour file that ends with a line break as one without.
+    ''' LCYC95 reads a contour file that ends with a line break as one without; a missing file stops
+    ''' the run with its message before any pass, also after an earlier cycle.
     ''' </summary>
     <Fact>
-    Public Sub Lcyc95ReadsItsContourFile()
+    Public Sub Lcyc95ReadsItsContourFileOrStopsWithoutIt()
         Dim prg As String = TestStart.Prg("G00 X52 Z2", "_CNAME=""KONTUR""",
             "R105=9 R106=0.2 R108=1 R109=0 R110=1 R111=0.3 R112=0.1", "LCYC95", "M30")
         RunSms(prg, New Dictionary(Of String, String) From {{"KONTUR.SPF", Kontur & vbCrLf}})
         TestStart.AssertEnd(52, 2)
+        RunSms(prg.Replace("KONTUR", "NONE"))
+        Assert.Equal(1, TestStart.Boxes.Count)
+        Assert.Contains("系统复位", TestStart.Main.TextBox2.Text)
     End Sub
 
     ''' <summary>
