@@ -289,8 +289,13 @@ Public Class frmTLocatePD
 
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
         reChangeTool = False
-        ' CInt throws on text that is not numeric. Val below instead reads a leading number and
-        ' yields 0 otherwise.
+        ' A position that is not a number is refused here, as CInt would throw on it. Val below
+        ' instead reads a leading number and yields 0 otherwise.
+        Dim tbs() As TextBox = {TextBox1, TextBox2, TextBox3, TextBox4, TextBox5, TextBox6, TextBox7, TextBox8, TextBox9, TextBox10, TextBox11, TextBox12}
+        If Array.Exists(tbs, Function(t) Not IsNumeric(t.Text)) Then
+            MsgBox("刀具位置必须是数字！", , "数控车模拟精灵提示：")
+            Exit Sub
+        End If
         TLocate(0).Y = CInt(TextBox1.Text)
         TLocate(0).X = CInt(TextBox2.Text)
         TLocate(1).Y = CInt(TextBox3.Text)
@@ -348,6 +353,11 @@ Public Class frmTLocatePD
         ' would misplace it.
         If frmMain.bLn = 0 Or frmMain.bDn = 0 Then
             MsgBox("请先设置好毛坯，显示比例建议设置不大于0.5。")
+            Exit Sub
+        End If
+        Dim tbs() As TextBox = {TextBox1, TextBox2, TextBox3, TextBox4, TextBox5, TextBox6, TextBox7, TextBox8, TextBox9, TextBox10, TextBox11, TextBox12}
+        If Array.Exists(tbs, Function(t) Not IsNumeric(t.Text)) Then
+            MsgBox("刀具位置必须是数字！", , "数控车模拟精灵提示：")
             Exit Sub
         End If
 

@@ -132,6 +132,27 @@ Public Class ToolTests
         End Try
     End Sub
 
+    ''' <summary>A position box left empty is refused by 刀具安装予览 and 确定 with a message; the layout stays.</summary>
+    <Fact>
+    Public Sub GangLayoutRefusesAnEmptyPosition()
+        TestStart.Begin()
+        Try
+            TestStart.ChooseType(2)
+            Forms.frmTool_B.Button1.PerformClick()
+            Dim l = Forms.frmTLocatePD
+            Dim keep As Point = frmTLocatePD.TLocate(0)
+            l.TextBox2.Text = ""
+            TestStart.Boxes.Clear()
+            l.Button3.PerformClick()
+            l.Button2.PerformClick()
+            Assert.Equal({"刀具位置必须是数字！", "刀具位置必须是数字！"}, TestStart.Boxes)
+            Assert.Equal(keep, frmTLocatePD.TLocate(0))
+        Finally
+            Forms.frmTLocatePD.Close()
+            TestStart.BackToType0()
+        End Try
+    End Sub
+
     ''' <summary>
     ''' rovTool counts forward through the stations (3 to 2 passes 4 and 1) and shifts by the
     ''' difference of the two stations' offsets, the diameter by twice the radial one; the tool
