@@ -245,6 +245,9 @@ Public Class frmMain
     End Sub
 
     Private Sub 刀具类型ToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles 刀具类型ToolStripMenuItem.Click
+        ' Checks the layout in use, so 选择刀具 without a click builds that one.
+        Dim rbs() As RadioButton = {frmToolsType.RadioButton1, frmToolsType.RadioButton2, frmToolsType.RadioButton3}
+        rbs(frmToolsType.toolsType).Checked = True
         frmToolsType.Show()
     End Sub
 

@@ -16,6 +16,17 @@ Public Class ToolTests
         Return fn
     End Function
 
+    ''' <summary>刀具类型 opens with the layout in use checked, so 选择刀具 without a click builds that one.</summary>
+    <Fact>
+    Public Sub ToolTypeOpensWithTheLayoutInUseChecked()
+        TestStart.Begin()
+        TestStart.BackToType0()
+        Forms.frmToolsType.Dispose()    'a first opening
+        TestStart.Main.刀具类型ToolStripMenuItem.PerformClick()
+        Assert.True(Forms.frmToolsType.RadioButton1.Checked)
+        Forms.frmToolsType.Hide()
+    End Sub
+
     <Fact>
     Public Sub CurrentToolOnlyDrawsTheUserToolAtT0202()
         TestStart.Begin()
