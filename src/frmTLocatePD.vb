@@ -152,7 +152,7 @@ Public Class frmTLocatePD
                 TextBox12.Enabled = True
 
                 TextBox1.Text = 50
-                TextBox3.Text = (Val(txtPDB_L.Text) - 100) / 5 + 50
+                TextBox3.Text = Int((Val(txtPDB_L.Text) - 120) / 5) + 50
                 TextBox5.Text = Int(2 * (Val(txtPDB_L.Text) - 120) / 5) + 50
                 TextBox7.Text = Int(3 * (Val(txtPDB_L.Text) - 120) / 5) + 50
                 TextBox9.Text = Int(4 * (Val(txtPDB_L.Text) - 120) / 5) + 50
@@ -275,7 +275,7 @@ Public Class frmTLocatePD
                 TextBox12.Enabled = True
 
                 TextBox1.Text = 50
-                TextBox3.Text = (Val(txtPDB_L.Text) - 100) / 5 + 50
+                TextBox3.Text = Int((Val(txtPDB_L.Text) - 120) / 5) + 50
                 TextBox5.Text = Int(2 * (Val(txtPDB_L.Text) - 120) / 5) + 50
                 TextBox7.Text = Int(3 * (Val(txtPDB_L.Text) - 120) / 5) + 50
                 TextBox9.Text = Int(4 * (Val(txtPDB_L.Text) - 120) / 5) + 50
