@@ -411,7 +411,7 @@ Public Class frmTLocatePD
         reChangeTool = True
         Dim HD, LT As Single
         HD = (0.99 * frmMain.PictureBox1.Size.Height / frmMain.per - frmMain.offHD) * 2 - TLocate(0).Y * 2
-        LT = 0
+        LT = frmMain.bLn - frmMain.offL
         frmMain.clstool1.hidetool("01", HD, LT)
         frmMain.PictureBox1.Refresh()
 
