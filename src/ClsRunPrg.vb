@@ -122,7 +122,7 @@ Public Class ClsRunPrg
                     ' leading blank line so the current line stays in the middle row.
                     If runNumber = 0 Then
                         '首句
-                        frmMain.TextBox2.Text = vbCrLf & prgLns(runNumber) & vbCrLf & prgLns(runNumber + 1)
+                        frmMain.TextBox2.Text = vbCrLf & prgLns(runNumber) & If(runNumber < UBound(prgLns), vbCrLf & prgLns(runNumber + 1), "")
                         frmMain.lblLine.Text = prgLns(runNumber)
                     End If
                     If runNumber > 0 And runNumber < UBound(prgLns) Then
@@ -132,8 +132,8 @@ Public Class ClsRunPrg
                         frmMain.lblLine.Text = prgLns(runNumber)
                     End If
                     ' On the last line there is no next line, and the current-line label is
-                    ' hidden.
-                    If runNumber = UBound(prgLns) Then
+                    ' hidden. A one-line program has only the first line's display.
+                    If runNumber = UBound(prgLns) And runNumber > 0 Then
                         '末句 
                         frmMain.TextBox2.Text = prgLns(runNumber - 1) & vbCrLf & prgLns(runNumber)
                         frmMain.lblLine.Visible = False
