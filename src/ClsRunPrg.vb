@@ -17,20 +17,20 @@ Public Class ClsRunPrg
 
     ''' <summary>
     ''' Reads the whole file at once and also stores the text in ClsPrj.subPrgLines, so the file is
-    ''' read only here and not again by runPrg.
+    ''' read only here and not again by runPrg. Bare LF line ends become CR+LF.
     ''' </summary>
     Public Sub New(ByVal fname As String)
         Me.prgFileName = fname
         Dim strPrg As String
         strPrg = My.Computer.FileSystem.ReadAllText(Me.prgFileName)
-        Me.prgLines = strPrg
+        Me.prgLines = strPrg.Replace(vbCrLf, vbLf).Replace(vbLf, vbCrLf)
         ClsPrj.subPrgLines = Me.prgLines
     End Sub
 
     Public Sub runPrg()
         Try
 
-            ' Splits on CR+LF only, so a file with bare LF line ends becomes one single line.
+            ' Splits on CR+LF, the line end that New gives every line, bare LF ones too.
             prgLns = Split(prgLines, vbCrLf)
             Me.isRunning = True
             Dim g98 As String = lineAll.mG_98, f0 As Single = lineAll.mF
