@@ -8,7 +8,7 @@ Public Class ClsRunPrg
     Public prgLns() As String
     Public isRunning As Boolean
     Public Waiting As Boolean
-    Public runNumber As Int16
+    Public runNumber As Integer
     Public ln
 
     Public Sub New()
