@@ -100,6 +100,7 @@ Public Class ClsPrj
             Case 2
                 tTypeName = "排刀"
         End Select
+        userToolB = "" '只有排刀有第二把用户刀具
         Select Case tType
             Case 0
                 tb1 = ClsTool.tB1
@@ -290,7 +291,7 @@ Public Class ClsPrj
         ' that same name.
         If tlnmTxt.Contains("用户自定义刀") = Nothing Then
             userTool = "无"
-            If tType = 3 Then
+            If tType = 2 Then
                 userToolB = "无"
             End If
         End If
