@@ -143,11 +143,13 @@ Public Class ClsTool
                     Dim pn As New Pen(bkcolor, 2)
                     pn.Alignment = Drawing2D.PenAlignment.Inset
                     frmMain.gr.DrawPolygon(pn, movePtsMR)
+                    pn.Dispose()
                 Else
                     frmMain.gr1.FillPolygon(Brushes.Red, movePts)
                     Dim pn As New Pen(bkcolor, 2)
                     pn.Alignment = Drawing2D.PenAlignment.Outset
                     frmMain.gr1.DrawPolygon(pn, movePtsMR)
+                    pn.Dispose()
                 End If
 
             Case True
@@ -156,11 +158,13 @@ Public Class ClsTool
                     Dim pn As New Pen(bkcolor, 2)
                     pn.Alignment = Drawing2D.PenAlignment.Inset
                     frmMain.gr.DrawPolygon(pn, movePts)
+                    pn.Dispose()
                 Else
                     frmMain.gr1.FillPolygon(Brushes.Red, movePtsMR)
                     Dim pn As New Pen(bkcolor, 2)
                     pn.Alignment = Drawing2D.PenAlignment.Outset
                     frmMain.gr1.DrawPolygon(pn, movePts)
+                    pn.Dispose()
                 End If
 
         End Select
@@ -195,6 +199,7 @@ Public Class ClsTool
                 Else
                     frmMain.gr1.DrawPolygon(pn, movePts)
                 End If
+                pn.Dispose()
 
             Case True
                 For i = 0 To UBound(movePts)
@@ -216,6 +221,7 @@ Public Class ClsTool
                 Else
                     frmMain.gr1.DrawPolygon(pn, movePtsMR)
                 End If
+                pn.Dispose()
         End Select
     End Sub
 
@@ -271,6 +277,7 @@ Public Class ClsTool
                     frmMain.gr1.FillPolygon(sb, movePtsMR)
                 End If
         End Select
+        sb.Dispose()
 
     End Sub
 

@@ -106,6 +106,7 @@ Public Class ClsTool_b
             Next
 
         Next i
+        tB.Dispose()
         If Not hidePDB Then
 
             Dim color As Color = Color.FromArgb(70, 0, 0, 255)
@@ -175,6 +176,7 @@ Public Class ClsTool_b
             Next
 
         Next i
+        tB.Dispose()
 
     End Sub
     Sub moveTool(t$, Dnow!, Lnow!)
@@ -233,6 +235,7 @@ Public Class ClsTool_b
             Next
 
         Next i
+        myBrush.Dispose()
 
     End Sub
     Sub changePD(t$)

@@ -139,6 +139,7 @@ Public Class ClsTool_a
                     pdata.Alignment = Drawing2D.PenAlignment.Outset
                     frmMain.gr1.DrawPolygon(pdata, movePtsMR)
                 End If
+                pdata.Dispose()
 
             Case sol
                 If highSpeed = False Then
@@ -154,6 +155,7 @@ Public Class ClsTool_a
                     pdata.Alignment = Drawing2D.PenAlignment.Outset
                     frmMain.gr1.DrawPolygon(pdata, movePts)
                 End If
+                pdata.Dispose()
         End Select
         If highSpeed = False Then
             frmMain.gr.FillRectangle(Brushes.Blue, dx + tStartOffX, dy + tStartOffY, frmTLocate.tbSide * frmMain.per, frmTLocate.tbSide * frmMain.per)
@@ -192,6 +194,8 @@ Public Class ClsTool_a
             pdata.Alignment = Drawing2D.PenAlignment.Outset
             frmMain.gr1.DrawPolygon(pdata, movePtsMR)
         End If
+        mybrush.Dispose()
+        pdata.Dispose()
 
     End Sub
     ''' <summary>
@@ -341,6 +345,7 @@ Public Class ClsTool_a
             frmMain.gr1.FillPolygon(mybrush, movePts45D)
             frmMain.gr1.FillPolygon(mybrush, movePtsRec45)
         End If
+        mybrush.Dispose()
         If highSpeed = False Then frmMain.PictureBox1.Refresh()
     End Sub
     ''' <summary>
@@ -484,6 +489,7 @@ Public Class ClsTool_a
         Else
             pdata.Alignment = Drawing2D.PenAlignment.Outset : frmMain.gr1.DrawPolygon(pdata, movePtsMR)
         End If
+        pdata.Dispose()
 
     End Sub
 
