@@ -255,11 +255,11 @@ Public Class line_FanucNew
                         If Not isG70 And Not ClsG71.outG72 Then clsG72_1.main()
 
                     Case 73
-                        If Not isG70 Then
+                        ' G73 runs on its own block only; G7X stays 73 for the G70 that finishes it.
+                        If Not isG70 And GOther = "73" Then
                             clsG73_1.main()
 
                         End If
-                        G7X = 0
                     Case 75
                         Dim clsG75_1 = New ClsG75
                         clsG75_1.main()

@@ -55,6 +55,16 @@ Public Class Gsk980Tests
     End Sub
 
     <Fact>
+    Public Sub FanucG70FinishesAfterG73AsGsk980Does()
+        Dim program As String = TestStart.Prg("G98 G00 X42 Z2", "G73 U2 W0 R2 F300", "G73 P30 Q40 U0 W0",
+            "N30 G00 X32", "N40 G01 Z-8", "G70 P30 Q40", "M30")
+        TimeTests.timeOf(program, 0)
+        Dim gsk As Double = frmTime.allTime
+        TimeTests.timeOf(program, 4)
+        Assert.Equal(gsk, frmTime.allTime, 2)
+    End Sub
+
+    <Fact>
     Public Sub M98RunsTheSubprogramPTimesThenReturns()
         TestStart.Run(0, TestStart.Prg("G00 X40 Z2", "M98 P20010", "G00 Z10", "M30"),
             New Dictionary(Of String, String) From {{"O0010.CNC", TestStart.Prg("G01 U-2 F300", "M99")}})
