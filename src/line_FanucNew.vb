@@ -202,10 +202,10 @@ Public Class line_FanucNew
                     ' The radius is cleared after each move so it does not carry into a later arc.
                     mR = 0
                 Case "32"
+                    moveType.Fm = mF
                     If strI <> "" Then
                         moveType.Fm = 25.4 / CSng(strI) 'dia or rad
                     End If
-                    moveType.Fm = mF
                     moveType.mvType = 4
                     moveType.mS = mS
                     ' Threading needs a positive spindle speed. Otherwise a message is shown and

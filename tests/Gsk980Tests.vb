@@ -65,6 +65,15 @@ Public Class Gsk980Tests
     End Sub
 
     <Fact>
+    Public Sub FanucG32TakesItsLeadFromI()
+        ' I25.4 threads per inch is a lead of 1 mm, as F1; the earlier feed F0.2 is not the lead.
+        TimeTests.timeOf(TestStart.Prg("G99 M03 S500 G01 X20 Z2 F0.2", "G32 Z-48 F1", "M30"), 4)
+        Dim f1 As Double = frmTime.allTime
+        TimeTests.timeOf(TestStart.Prg("G99 M03 S500 G01 X20 Z2 F0.2", "G32 Z-48 I25.4", "M30"), 4)
+        Assert.Equal(f1, frmTime.allTime, 2)
+    End Sub
+
+    <Fact>
     Public Sub M98RunsTheSubprogramPTimesThenReturns()
         TestStart.Run(0, TestStart.Prg("G00 X40 Z2", "M98 P20010", "G00 Z10", "M30"),
             New Dictionary(Of String, String) From {{"O0010.CNC", TestStart.Prg("G01 U-2 F300", "M99")}})
