@@ -298,7 +298,7 @@ Public Class line_FanucNew
     Private Function lookV(ByVal strTmp As String) As Single
         Dim strV_0 As String
 
-        If Left(strTmp, 1) = "[" And Right(strTmp, 1) = "[" Then
+        If Left(strTmp, 1) = "[" And Right(strTmp, 1) = "]" Then
             strV_0 = Mid(strTmp, 2, (strTmp.Length - 2))                '去参数外面的[]――[#110]
         Else
             strV_0 = strTmp                                             '原数返回
