@@ -209,8 +209,8 @@ Public Class lineAll
                             Exit Sub
                         End If
                     Case "S"
-                        ' The value goes into a Short.
-                        mS = CInt(v)
+                        ' A numeric value goes into a Short; a variable or expression leaves mS as it was.
+                        If IsNumeric(v) Then mS = CInt(v)
                     Case "F" : strF = v
                         '五.242 
                         If Left(strF, 1) = "#" Then Continue For

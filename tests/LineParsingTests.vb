@@ -16,6 +16,14 @@ Public Class LineParsingTests
     End Sub
 
     <Fact>
+    Public Sub AnSWordGivenByAnExpressionKeepsTheSpeed()
+        lineAll.mS = 500
+        Dim ln As New lineAll("S[#1] X20")
+        Assert.Equal("20", lineAll.strX)
+        Assert.Equal(500S, lineAll.mS)
+    End Sub
+
+    <Fact>
     Public Sub M30EndsTheProgramAndTheBlockAndASingleWordIsSingle()
         endPrg = False
         Dim ln As New lineAll("M30 X5")
