@@ -65,6 +65,8 @@ Public Class ClsG65
             Qvalue = hzV(Qnumber)
 
         ElseIf Left(cmdLine(i + 2), 3) = "Q-#" Then
+            Dim x As Short = CInt(Right(cmdLine(i + 2), 3))
+            TDa = CShort(x \ 100) * 100
             Qnumber = CShort(CInt(Right(cmdLine(i + 2), 3)) - TDa)
             Qvalue = -1 * hzV(Qnumber)
 
@@ -111,6 +113,8 @@ Public Class ClsG65
             Rvalue = hzV(Rnumber)
 
         ElseIf Left(cmdLine(i + 3), 3) = "R-#" Then
+            Dim x As Short = CInt(Right(cmdLine(i + 3), 3))
+            TDa = CShort(x \ 100) * 100
             Rnumber = CShort(CInt(Right(cmdLine(i + 3), 3)) - TDa)
             Rvalue = -1 * hzV(Rnumber)
 

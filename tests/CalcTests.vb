@@ -73,6 +73,9 @@ Public Class CalcTests
         Assert.True(g.Skip)
         Assert.Equal(1S, g.gotoIndex)
         Assert.False(g65("G65 H84 P20 Q2 R1").Skip)
+        ' Q-#101 reads #101 (hzV(1)) as Q#101 does, not an offset left by another operand.
+        hzV(1) = 5
+        Assert.True(g65("G65 H84 P20 Q-#101 R0").Skip)
         dataErr = False
         g65("G65 H05 P#106 Q1 R0")
         Assert.True(dataErr)
