@@ -265,10 +265,10 @@ Public Class line_FanucNew
                         clsG75_1.main()
                         G7X = 0
 
-                        ' G75 and G76 advance the program pointer themselves. Inside a subprogram
-                        ' the main pointer moves to one past the subprogram's pointer.
+                        ' G75 and G76 step the program pointer past their second block themselves;
+                        ' inside a subprogram, the subprogram's pointer.
                         If Not M98 Then frmMain.clsRunPrg1.runNumber += 1
-                        If M98 Then frmMain.clsRunPrg1.runNumber = frmMain.clsRunPrg_sub.runNumber + 1
+                        If M98 Then frmMain.clsRunPrg_sub.runNumber += 1
 
                     Case 76
                         Dim clsG76_1 = New ClsG76
@@ -276,7 +276,7 @@ Public Class line_FanucNew
                         G7X = 0
 
                         If Not M98 Then frmMain.clsRunPrg1.runNumber += 1
-                        If M98 Then frmMain.clsRunPrg1.runNumber = frmMain.clsRunPrg_sub.runNumber + 1
+                        If M98 Then frmMain.clsRunPrg_sub.runNumber += 1
 
                 End Select
         End Select

@@ -80,7 +80,7 @@ Public Class Gsk980Tests
         TestStart.AssertEnd(36, 10)
     End Sub
 
-    ''' <summary>A G75 in a subprogram reads its second block from the subprogram.</summary>
+    ''' <summary>A G75 in a subprogram (GSK980, Fanuc) reads its second block from the subprogram.</summary>
     <Fact>
     Public Sub G75InASubprogramGroovesAsInTheMainProgram()
         Dim groove() As String = {"G00 X42 Z-12", "G75 R0.5", "G75 X30 Z-15 P2000 Q3000 F300", "G00 Z2"}
@@ -88,6 +88,9 @@ Public Class Gsk980Tests
         Dim direct As Double = frmTime.allTime
         TimeTests.timeOf(TestStart.Prg("G98 M03 S500", "G00 X42 Z2", "M98 P0010", "G00 X60 Z10", "M30"), 0,
             New Dictionary(Of String, String) From {{"O0010.CNC", String.Join(vbCrLf, groove) & vbCrLf & "M99"}})
+        Assert.Equal(direct, frmTime.allTime, 2)
+        TimeTests.timeOf(TestStart.Prg("G98 M03 S500", "G00 X42 Z2", "M98 P0010", "G00 X60 Z10", "M30"), 4,
+            New Dictionary(Of String, String) From {{"O0010", String.Join(vbCrLf, groove) & vbCrLf & "M99"}})
         Assert.Equal(direct, frmTime.allTime, 2)
     End Sub
 
