@@ -183,7 +183,7 @@ Public Class line_FanucNew
                 mR = lookV(strR)
             End If
             If Left(strF, 1) = "#" Or Left(strF, 2) = "-#" Then
-                mF = lookV(strF)
+                mF = lookV(strF) : setFm0()
             End If
         End If
         '================================================================================================

@@ -33,8 +33,8 @@ Public Class TimeTests
     End Sub
 
     ''' <summary>
-    ''' An F given by a variable (HNC F#1, Siemens F=R1) is the feed of its own block: 50 mm at
-    ''' F100 take 30 s after a first block at F300.
+    ''' An F given by a variable (HNC and Fanuc F#1, Siemens F=R1) is the feed of its own block:
+    ''' 50 mm at F100 take 30 s after a first block at F300.
     ''' </summary>
     <Fact>
     Public Sub FeedByAVariableHoldsForItsOwnBlock()
@@ -43,6 +43,8 @@ Public Class TimeTests
         timeOf(TestStart.Prg("G94 G00 X20 Z0", "G01 X20 Z-1 F300", "G01 X20 Z-51 F100", "M30"), 2)
         Assert.Equal(frmTime.allTime, hnc, 2)
         timeOf(TestStart.Prg("G94 G00 X20 Z0", "G01 X20 Z-1 F300", "R1=100", "G01 X20 Z-51 F=R1", "M30"), 3)
+        Assert.Equal(frmTime.allTime, hnc, 2)
+        timeOf(TestStart.Prg("G98 G00 X20 Z0", "G01 X20 Z-1 F300", "#1=100", "G01 X20 Z-51 F#1", "M30"), 4)
         Assert.Equal(frmTime.allTime, hnc, 2)
     End Sub
 
