@@ -52,11 +52,16 @@ Public Module TestStart
     ''' <summary>
     ''' Chooses the controller from the menu, writes the program (and subprogram files beside it) to
     ''' a new folder, opens it in the program window, puts the tool back at the reference point
-    ''' after 《恢复》, and runs it with the cycle-start button.
+    ''' after 《恢复》, and runs it with the cycle-start button. A run still going after 30 s is reset,
+    ''' so a program that never ends fails its test.
     ''' </summary>
     Public Function Run(ByVal ncType As Short, ByVal program As String, Optional ByVal subFiles As Dictionary(Of String, String) = Nothing) As String
         Dim file As String = Open(ncType, program, subFiles)
+        Dim guard As New Timer With {.Interval = 30000}
+        AddHandler guard.Tick, Sub() Main.ext()
+        guard.Start()
         Main.Command4.PerformClick()
+        guard.Dispose()
         Return file
     End Function
 
