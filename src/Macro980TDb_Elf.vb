@@ -173,7 +173,7 @@ Public Class Macro980TDb_Elf
         cmdLine = Split(strLine)
 
 
-        ' Runs only on the first entry. end_W stays set after DoEndW clears firstP_W, so later
+        ' Runs only on a loop's first entry. end_W stays set after DoEndW clears firstP_W, so later
         ' passes re-record only the start block.
         If firstP_W = 0 And end_W = 0 Then
             findWhileEnd()
@@ -250,6 +250,8 @@ Public Class Macro980TDb_Elf
                 Else
                     end_W0 = end_W
                 End If
+                ' A loop inside no other loop is done: the next WHILE finds its own bounds.
+                If Not isInWhile Or firstP_W = firstP_W_in Then firstP_W = 0 : firstP_W_in = 0 : end_W = 0 : end_W_in = 0
 
                 If Line_GSK980New.M98 Then
                     frmMain.clsRunPrg_sub.runNumber = end_W0
@@ -271,8 +273,9 @@ Public Class Macro980TDb_Elf
     ''' <summary>
     ''' Scans forward from the current block, so the WHILE being run is counted too. Each WHILE
     ''' overwrites firstP_W_in. The first END after a WHILE goes to end_W_in and the next END to
-    ''' end_W. An END seen before any WHILE goes straight to end_W. Only the tokens END, END1 and
-    ''' END2 are matched.
+    ''' end_W; with no other WHILE before it, the first END closes the loop being started and the
+    ''' scan stops. An END seen before any WHILE goes straight to end_W. Only the tokens END, END1
+    ''' and END2 are matched.
     ''' </summary>
     Private Shared Sub findWhileEnd()
         Dim Line() As String
@@ -306,6 +309,7 @@ Public Class Macro980TDb_Elf
                     If isFindWhile Then
                         If end_W_in = 0 Then
                             end_W_in = k
+                            If firstP_W_in = n Then Return
                         Else
                             end_W = k
                             Return

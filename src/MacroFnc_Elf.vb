@@ -145,7 +145,7 @@ Public Class MacroFnc_Elf
         cmdLine = Split(strLine, " ")
 
         ' The program is scanned for loop bounds only while both outer markers are zero. end_W is
-        ' never cleared here, so later passes reuse the same bounds.
+        ' cleared only when the loop is left, so later passes reuse the same bounds.
         If firstP_W = 0 And end_W = 0 Then
             Call findWhileEnd()
         End If
@@ -214,6 +214,8 @@ Public Class MacroFnc_Elf
             Else
                 loopNb = end_W
             End If
+            ' A loop inside no other loop is done: the next WHILE finds its own bounds.
+            If Not isInWhile Or firstP_W = firstP_W_in Then firstP_W = 0 : firstP_W_in = 0 : end_W = 0 : end_W_in = 0
             If Line_GSK980New.M98 Then
                 frmMain.clsRunPrg_sub.runNumber = loopNb
             Else
@@ -255,11 +257,13 @@ Public Class MacroFnc_Elf
                     isWhile = True
                 End If
                 ' Only END, END1 and END2 count. Once a WHILE has been seen, the first END goes to
-                ' end_W_in and the second to end_W. Only one level of nesting is recorded.
+                ' end_W_in and the second to end_W; with no other WHILE before it, the first END
+                ' closes the loop being started. Only one level of nesting is recorded.
                 If cmdLine(j) = "END" Or cmdLine(j) = "END1" Or cmdLine(j) = "END2" Then
                     If isWhile Then
                         If end_W_in = 0 Then
                             end_W_in = i
+                            If firstP_W_in = tmpidx Then Exit Sub
                         Else
                             end_W = i
                             Exit Sub

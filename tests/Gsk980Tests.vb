@@ -124,6 +124,16 @@ Public Class Gsk980Tests
         TestStart.AssertEnd(34, 10)
     End Sub
 
+    ''' <summary>A loop after a finished one runs between its own WHILE and END.</summary>
+    <Theory>
+    <InlineData(0)>
+    <InlineData(4)>
+    Public Sub ASecondWhileAfterAFinishedOneRunsItsOwnLoop(ByVal ncType As Short)
+        TestStart.Run(ncType, TestStart.Prg("G98 G00 X40 Z2", "#1=0", "WHILE [#1 LT 2] DO1", "G01 U-2 F300",
+            "#1=#1+1", "END1", "WHILE [#1 LT 4] DO1", "G01 W-2", "#1=#1+1", "END1", "M30"))
+        TestStart.AssertEnd(36, -2)
+    End Sub
+
     <Fact>
     Public Sub G50SetsTheFrameAndG28ReturnsToTheReferencePoint()
         Try
