@@ -180,14 +180,17 @@ Public Class ClsRunPrg
             End If
 
             '全部清零
-            MacroFnc_Elf.firstP_W = 0
-            MacroFnc_Elf.firstP_W_in = 0
-            MacroFnc_Elf.end_W = 0
-            MacroFnc_Elf.end_W_in = 0
-            Macro980TDb_Elf.firstP_W = 0
-            Macro980TDb_Elf.firstP_W_in = 0
-            Macro980TDb_Elf.end_W = 0
-            Macro980TDb_Elf.end_W_in = 0
+            ' Only when the main program ends: a loop that called the subprogram goes on.
+            If Not Line_GSK980New.M98 Then
+                MacroFnc_Elf.firstP_W = 0
+                MacroFnc_Elf.firstP_W_in = 0
+                MacroFnc_Elf.end_W = 0
+                MacroFnc_Elf.end_W_in = 0
+                Macro980TDb_Elf.firstP_W = 0
+                Macro980TDb_Elf.firstP_W_in = 0
+                Macro980TDb_Elf.end_W = 0
+                Macro980TDb_Elf.end_W_in = 0
+            End If
 
             myCal_2010.P1 = 0
             ClsG65.P1 = 0

@@ -135,6 +135,13 @@ Public Class Gsk980Tests
     End Sub
 
     <Fact>
+    Public Sub WhileGoesOnAfterTheSubprogramItCalls()
+        TestStart.Run(0, TestStart.Prg("G00 X40 Z2", "#1=0", "WHILE [#1 LT 2] DO1", "M98 P0010", "#1=#1+1", "END1",
+            "G00 Z10", "M30"), New Dictionary(Of String, String) From {{"O0010.CNC", TestStart.Prg("G01 U-2 F300", "M99")}})
+        TestStart.AssertEnd(36, 10)
+    End Sub
+
+    <Fact>
     Public Sub G50SetsTheFrameAndG28ReturnsToTheReferencePoint()
         Try
             Dim offL As Single = TestStart.Main.offL
