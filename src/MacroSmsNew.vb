@@ -78,10 +78,11 @@ Public Class MacroSmsNew
                 ' does not limit the search.
                 Case "GOTOB", "GOTOF"
                     mk = strLine(i + 1)
+                    ' A label that no line carries stops the run.
+                    If gotoMark(mk) < 0 Then MsgBox("跳转标记" & mk & "不存在！", , "数控车模拟精灵提示：") : frmMain.ext() : Exit Sub
 
                     If Line_GSK980New.M98 Then
-                        ' The - 1 makes the label line the next one read. An unknown label gives
-                        ' 0, so runNumber becomes -1.
+                        ' The - 1 makes the label line the next one read.
                         frmMain.clsRunPrg_sub.runNumber = gotoMark(mk) - 1
                     Else
                         frmMain.clsRunPrg1.runNumber = gotoMark(mk) - 1
@@ -104,7 +105,7 @@ Public Class MacroSmsNew
 
     ''' <summary>
     ''' A label line is one whose first word is the label followed by ":", such as "L1:" for "GOTOF
-    ''' L1".
+    ''' L1". Returns -1 when no line carries the label.
     ''' </summary>
     Public Shared Function gotoMark(ByVal mk As String) As Short
         Dim i As Short
@@ -115,6 +116,7 @@ Public Class MacroSmsNew
 
         If Line_GSK980New.M98 Then prgL = frmMain.clsRunPrg_sub.prgLns
 
+        gotoMark = -1
         For i = 0 To UBound(prgL)
             s = Split(prgL(i), " ")
             If s(0) = mk & ":" Then

@@ -35,6 +35,15 @@ Public Class SmsTests
         TestStart.AssertEnd(40, -4)
     End Sub
 
+    ''' <summary>A jump to a label that no line carries stops the run, not starts it again.</summary>
+    <Fact>
+    Public Sub GotoToAMissingLabelStopsTheRun()
+        hzV(9) = 0
+        RunSms(TestStart.Prg("G00 X40 Z2", "R9=R9+1", "IF R9 < 3 GOTOF MX", "M30"))
+        Assert.Equal({"跳转标记MX不存在！"}, TestStart.Boxes)
+        Assert.Equal(1.0F, hzV(9))
+    End Sub
+
     ''' <summary>
     ''' R105: 1 roughs, 5 runs the contour once, 9 does both; 2 (G72 direction) cuts nothing.
     ''' The feed path length (moveTime.lTotal) tells them apart; each ends back at the start.
