@@ -603,8 +603,8 @@ Public Class lineAll
     End Sub
 
     ''' <summary>
-    ''' Matches whole words exactly, so NMark must be written as in the program. Not found also
-    ''' returns 0, the same as a match on the first line.
+    ''' Matches whole words exactly, so NMark must be written as in the program. A jump to a block
+    ''' that no line carries shows a message and stops the run (frmMain.ext); findN is then 0.
     ''' </summary>
     Public Shared Function findN(ByVal NMark As String, isSubPrg As Boolean) As Short
         Dim prgs() As String = frmMain.clsRunPrg1.prgLns
@@ -618,6 +618,7 @@ Public Class lineAll
                 End If
             Next
         Next
+        MsgBox("程序段" & NMark & "不存在！", , "数控车模拟精灵提示：") : frmMain.ext()
         findN = 0
     End Function
 

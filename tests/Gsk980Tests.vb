@@ -117,6 +117,15 @@ Public Class Gsk980Tests
         TestStart.AssertEnd(40, 10)
     End Sub
 
+    ''' <summary>A jump to a block that no line carries stops the run, not starts it again.</summary>
+    <Fact>
+    Public Sub GotoToAMissingBlockStopsTheRun()
+        hzV(9) = 0
+        TestStart.Run(0, TestStart.Prg("G00 X40 Z2", "#9=#9+1", "IF [#9 LT 3] GOTO99", "M30"))
+        Assert.Equal({"程序段N99不存在！"}, TestStart.Boxes)
+        Assert.Equal(1.0F, hzV(9))
+    End Sub
+
     <Fact>
     Public Sub WhileLeavesAfterItsEndWhenFalse()
         TestStart.Run(0, TestStart.Prg("G00 X40 Z2", "#1=0", "WHILE [#1 LT 3] DO1", "G01 U-2 F300", "#1=#1+1",
