@@ -59,8 +59,8 @@ Public Class macroHzNew
         cmdLine = Split(strLine, " ")
 
         ' Located before the condition is read; DoElse later relies on secondP.
-        firstP = lineAll.findN("ELSE", False)
-        secondP = lineAll.findN("ENDIF", False)
+        firstP = findWord("ELSE")
+        secondP = findWord("ENDIF")
 
         For i = 0 To UBound(cmdLine)
             If cmdLine(i) = "IF" Then
@@ -83,9 +83,9 @@ Public Class macroHzNew
                 ' An ELSE counts only if its position is positive and before the ENDIF; otherwise
                 ' a false condition goes straight to ENDIF.
                 If firstP > 0 And firstP < secondP Then
-                    frmMain.clsRunPrg1.runNumber = firstP
+                    If line_HncNew.M98 Then frmMain.clsRunPrg_sub.runNumber = firstP Else frmMain.clsRunPrg1.runNumber = firstP
                 Else
-                    frmMain.clsRunPrg1.runNumber = secondP
+                    If line_HncNew.M98 Then frmMain.clsRunPrg_sub.runNumber = secondP Else frmMain.clsRunPrg1.runNumber = secondP
                 End If
                 ' isLoop_If records that the true branch ran, so that reaching ELSE skips to
                 ' ENDIF.
@@ -101,7 +101,9 @@ Public Class macroHzNew
     ''' skipped.
     ''' </summary>
     Public Shared Sub DoElse()
-        If isLoop_If Then frmMain.clsRunPrg1.runNumber = secondP
+        If isLoop_If Then
+            If line_HncNew.M98 Then frmMain.clsRunPrg_sub.runNumber = secondP Else frmMain.clsRunPrg1.runNumber = secondP
+        End If
     End Sub
 
     Public Shared Sub DoWhile(ByVal strLine As String)
@@ -110,7 +112,7 @@ Public Class macroHzNew
         Dim a As String
         cmdLine = Split(strLine, " ")
         ' The loop start is saved here so that DoEndW can jump back to it.
-        firstP_W = lineAll.findN("WHILE", False)
+        firstP_W = findWord("WHILE")
         a = ""
 
         For i = 0 To UBound(cmdLine)
@@ -136,7 +138,7 @@ Public Class macroHzNew
                 isLoop = True
             Else
                 isLoop = False
-                frmMain.clsRunPrg1.runNumber = lineAll.findN("ENDW", False)
+                If line_HncNew.M98 Then frmMain.clsRunPrg_sub.runNumber = findWord("ENDW") Else frmMain.clsRunPrg1.runNumber = findWord("ENDW")
                 Exit Sub
             End If
         End If
@@ -277,7 +279,7 @@ Public Class macroHzNew
                 Exit Function
             End If
             ' On a line that starts with a block number, the keyword is the second word.
-            If Left(sa(0), 1) = "N" Then
+            If Left(sa(0), 1) = "N" And UBound(sa) > 0 Then
                 If sa(1) = NMark Then
                     findWord = i
                     Exit Function

@@ -73,6 +73,28 @@ Public Class HncTests
     End Sub
 
     ''' <summary>
+    ''' Loops and IF blocks one after another each go to their own ENDW, ELSE and ENDIF; the search
+    ''' passes over a line of only a block number.
+    ''' </summary>
+    <Fact>
+    Public Sub LoopsAndIfBlocksOneAfterAnotherKeepToTheirOwnEnds()
+        RunHnc(TestStart.Prg("%0005", "#1=0", "G00 X40 Z2", "WHILE [#1 LT 2]", "G91 G01 X-2 F100", "#1=#1+1", "ENDW",
+            "WHILE [#1 LT 4]", "N10", "G91 G01 Z-2 F100", "#1=#1+1", "ENDW", "G90",
+            "IF [#1 EQ 4]", "G00 X30", "ENDIF", "IF [#1 EQ 1]", "G00 X20", "ELSE", "G00 Z8", "ENDIF", "M30"))
+        TestStart.AssertEnd(30, 8)
+    End Sub
+
+    ''' <summary>A false WHILE and a false IF in a subprogram jump to its own ENDW and ELSE.</summary>
+    <Fact>
+    Public Sub FalseWhileAndIfInASubprogramJumpWithinIt()
+        Dim subs As New Dictionary(Of String, String)
+        subs("O1001") = TestStart.Prg("%1001", "WHILE [#1 LT 3]", "G01 X30 F100", "ENDW",
+            "IF [#1 EQ 1]", "G00 Z5", "ELSE", "G00 X20", "ENDIF", "M99")
+        RunHnc(TestStart.Prg("%0004", "#1=5", "G00 X40 Z2", "M98 P1001", "G00 Z10", "M30"), subs)
+        TestStart.AssertEnd(20, 10)
+    End Sub
+
+    ''' <summary>
     ''' Under G91, G28 X0 Z0 goes to the reference point straight from where the tool is.
     ''' </summary>
     <Fact>
