@@ -174,6 +174,9 @@ Public Class frmMain
         endPrg = False : dataErr = False : lineAll.mS = 0 : ClsPrj.subPrgName = ""
         m_Pause = False : 暂停ToolStripMenuItem.Checked = False
         Line_GSK980New.G7X = 0 : Line_GSK980New.isG70 = False : Line_GSK980New.M98 = False : ClsG71.outG71 = False : ClsG71.outG72 = False
+        ' A run that was reset inside a WHILE loop leaves its bounds; the next run finds its own.
+        Macro980TDb_Elf.firstP_W = 0 : Macro980TDb_Elf.firstP_W_in = 0 : Macro980TDb_Elf.end_W = 0 : Macro980TDb_Elf.end_W_in = 0
+        MacroFnc_Elf.firstP_W = 0 : MacroFnc_Elf.firstP_W_in = 0 : MacroFnc_Elf.end_W = 0 : MacroFnc_Elf.end_W_in = 0
         Command4.BackColor = SystemColors.Control
         clsRunPrg1 = New ClsRunPrg(frmPrg1.prgFileName)
         running = True

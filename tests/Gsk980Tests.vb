@@ -138,6 +138,8 @@ Public Class Gsk980Tests
     <InlineData(0)>
     <InlineData(4)>
     Public Sub ASecondWhileAfterAFinishedOneRunsItsOwnLoop(ByVal ncType As Short)
+        ' Bounds left by a run reset inside a loop are not this program's.
+        Macro980TDb_Elf.end_W = 9 : MacroFnc_Elf.end_W = 9
         TestStart.Run(ncType, TestStart.Prg("G98 G00 X40 Z2", "#1=0", "WHILE [#1 LT 2] DO1", "G01 U-2 F300",
             "#1=#1+1", "END1", "WHILE [#1 LT 4] DO1", "G01 W-2", "#1=#1+1", "END1", "M30"))
         TestStart.AssertEnd(36, -2)
