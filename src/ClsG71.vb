@@ -59,6 +59,14 @@ Public Class ClsG71
                     Pn = "N" & cmd
                 Case "Q"c
                     Qn = "N" & cmd
+                Case "F"c
+                    ' The feed may also stand in the second block, as in G71 P10 Q20 U0.5 W0.1 F150.
+                    If lineAll.mG_98 = "98" Then
+                        moveType.Fm0 = CSng(cmd)
+                    ElseIf lineAll.mG_98 = "99" Then
+                        moveType.Fm0 = CSng(cmd) * lineAll.mS
+                    End If
+                    lineAll.mF = CSng(Str(moveType.Fm0))
             End Select
         Next
         ln1 = New lineAll

@@ -65,6 +65,14 @@ Public Class Gsk980Tests
     End Sub
 
     <Fact>
+    Public Sub FanucRoughingTakesItsFeedFromTheSecondBlockToo()
+        TimeTests.timeOf(TestStart.Prg("G98 G00 X42 Z2", "G71 U1 R0.5 F300", "G71 P10 Q20 U0 W0", "N10 G00 X30", "G01 Z-10", "N20 X42", "M30"), 4)
+        Dim t As Double = frmTime.allTime
+        TimeTests.timeOf(TestStart.Prg("G98 G00 X42 Z2", "G71 U1 R0.5", "G71 P10 Q20 U0 W0 F300", "N10 G00 X30", "G01 Z-10", "N20 X42", "M30"), 4)
+        Assert.Equal(t, frmTime.allTime, 2)
+    End Sub
+
+    <Fact>
     Public Sub FanucG32TakesItsLeadFromI()
         ' I25.4 threads per inch is a lead of 1 mm, as F1; the earlier feed F0.2 is not the lead.
         TimeTests.timeOf(TestStart.Prg("G99 M03 S500 G01 X20 Z2 F0.2", "G32 Z-48 F1", "M30"), 4)
