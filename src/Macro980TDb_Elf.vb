@@ -173,9 +173,14 @@ Public Class Macro980TDb_Elf
         cmdLine = Split(strLine)
 
 
+        ' A WHILE at neither recorded start begins a new loop: the bounds of a loop that a jump
+        ' left are not its own, and a new scan starts outside any loop.
+        Dim iW As Integer = If(Line_GSK980New.M98, frmMain.clsRunPrg_sub.runNumber, frmMain.clsRunPrg1.runNumber)
+        If firstP_W <> 0 And iW <> firstP_W And iW <> firstP_W_in Then firstP_W = 0 : firstP_W_in = 0 : end_W = 0 : end_W_in = 0
         ' Runs only on a loop's first entry. end_W stays set after DoEndW clears firstP_W, so later
         ' passes re-record only the start block.
         If firstP_W = 0 And end_W = 0 Then
+            isInWhile = False
             findWhileEnd()
         End If
 

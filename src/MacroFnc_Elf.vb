@@ -144,9 +144,14 @@ Public Class MacroFnc_Elf
 
         cmdLine = Split(strLine, " ")
 
+        ' A WHILE at neither recorded start begins a new loop: the bounds of a loop that a jump
+        ' left are not its own, and a new scan starts outside any loop.
+        Dim iW As Integer = If(Line_GSK980New.M98, frmMain.clsRunPrg_sub.runNumber, frmMain.clsRunPrg1.runNumber)
+        If firstP_W <> 0 And iW <> firstP_W And iW <> firstP_W_in Then firstP_W = 0 : firstP_W_in = 0 : end_W = 0 : end_W_in = 0
         ' The program is scanned for loop bounds only while both outer markers are zero. end_W is
         ' cleared only when the loop is left, so later passes reuse the same bounds.
         If firstP_W = 0 And end_W = 0 Then
+            isInWhile = False
             Call findWhileEnd()
         End If
         If firstP_W = 0 Then

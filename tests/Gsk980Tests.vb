@@ -151,6 +151,10 @@ Public Class Gsk980Tests
         TestStart.Run(ncType, TestStart.Prg("G98 G00 X40 Z2", "#1=0", "WHILE [#1 LT 2] DO1", "G01 U-2 F300",
             "#1=#1+1", "END1", "WHILE [#1 LT 4] DO1", "G01 W-2", "#1=#1+1", "END1", "M30"))
         TestStart.AssertEnd(36, -2)
+        ' The same after a first loop left by a jump.
+        TestStart.Run(ncType, TestStart.Prg("G98 G00 X40 Z2", "#1=0", "WHILE [#1 LT 5] DO1", "G01 U-2 F300", "#1=#1+1",
+            "IF [#1 EQ 2] GOTO50", "END1", "N50 #1=0", "WHILE [#1 LT 2] DO1", "G01 W-2", "#1=#1+1", "END1", "M30"))
+        TestStart.AssertEnd(36, -2)
     End Sub
 
     <Fact>
