@@ -120,7 +120,7 @@ Module Macro928TEa
         Else
             s1 = Right(strLine, strLine.Length - ie - 4)
         End If
-        If Left(ss, 1) = "(" And Right(ss, 1) = ")" Then
+        If Left(ss, 1) = "(" And Right(ss, 1) = "(" Then
             ss = Mid(ss, 2, ss.Length - 2)              ' 括号
         End If
         If IfExpr(ss) Then                              ' 判断比较表达式
