@@ -25,6 +25,10 @@ Public Class ClsG76
     Overridable Sub main()
         Dim prgLns() As String = Split(frmMain.clsRunPrg1.prgLns(frmMain.clsRunPrg1.runNumber), " ")
         Dim prgLns1() As String = Split(frmMain.clsRunPrg1.prgLns(frmMain.clsRunPrg1.runNumber + 1), " ")
+        If Line_GSK980New.M98 Then
+            prgLns = Split(frmMain.clsRunPrg_sub.prgLns(frmMain.clsRunPrg_sub.runNumber), " ")
+            prgLns1 = Split(frmMain.clsRunPrg_sub.prgLns(frmMain.clsRunPrg_sub.runNumber + 1), " ")
+        End If
         Dim skipoff As Boolean
 
         D0 = Dnow

@@ -102,6 +102,20 @@ Public Class Gsk980Tests
         Assert.Equal(direct, frmTime.allTime, 2)
     End Sub
 
+    ''' <summary>A G76 in a subprogram reads its two blocks from the subprogram.</summary>
+    <Fact>
+    Public Sub G76InASubprogramThreadsAsInTheMainProgram()
+        Dim thread() As String = {"G76 P010060 Q100 R0.1", "G76 X38 Z-8 P1000 Q500 F2", "G00 X42 Z2"}
+        TimeTests.timeOf(TestStart.Prg("G98 M03 S500 G00 X42 Z2", String.Join(vbCrLf, thread), "M30"))
+        Dim direct As Double = frmTime.allTime
+        TimeTests.timeOf(TestStart.Prg("G98 M03 S500 G00 X42 Z2", "M98 P0010", "M30"), 0,
+            New Dictionary(Of String, String) From {{"O0010.CNC", String.Join(vbCrLf, thread) & vbCrLf & "M99"}})
+        Assert.Equal(direct, frmTime.allTime, 2)
+        TimeTests.timeOf(TestStart.Prg("G98 M03 S500 G00 X42 Z2", "M98 P0010", "M30"), 4,
+            New Dictionary(Of String, String) From {{"O0010", String.Join(vbCrLf, thread) & vbCrLf & "M99"}})
+        Assert.Equal(direct, frmTime.allTime, 2)
+    End Sub
+
     ''' <summary>An explicit Z0 ends the groove at Z0.</summary>
     <Fact>
     Public Sub G75GroovesToAnExplicitZ0()
