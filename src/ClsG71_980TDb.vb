@@ -270,7 +270,7 @@ Public Class ClsG71_Hnc
                     lineAll.mF = Str(moveType.Fm0)          'force mF to Double type
                 Case "T"
                 Case "S"
-                    lineAll.mS = CSng(num)
+                    If IsNumeric(num) Then lineAll.mS = CSng(num)
             End Select
         Next
         startN = findN(Pn) : endN = findN(Qn)   ' Get the start and end step number of G71
