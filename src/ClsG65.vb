@@ -153,8 +153,8 @@ Public Class ClsG65
             Case "H33"
                 hzV(Pnumber) = CSng(Qvalue * Math.Tan(Rvalue * CSng(Math.PI) / 180))
             Case "H80"
-                ' findN gives the line index of the N label. If the label is missing it returns 0,
-                ' so the jump goes to the first line.
+                ' findN gives the line index of the N label. A missing label stops the run with a
+                ' message.
                 gotoIndex = CShort(ClsG71.findN(NMark))
                 Skip = True
                 gotoIndex = CShort(ClsG71.findN(NMark))

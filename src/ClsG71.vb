@@ -72,6 +72,7 @@ Public Class ClsG71
         ln1 = New lineAll
         startN = findN(Pn)
         endN = findN(Qn)
+        If reset Then Exit Sub
         ' The array bounds are inclusive, so there is one entry per block from P to Q.
         ReDim G71Data_1(endN - startN)
         prgLns1 = frmMain.clsRunPrg1.prgLns
@@ -190,9 +191,11 @@ Public Class ClsG71
             strTemp = Split(prgLines(i), " ")
             If strTemp(0) = NMark Then
                 findN = CShort(i)
-                Exit For
+                Exit Function
             End If
         Next
+        ' A block that no line carries shows a message, once, and stops the run; findN is then 0.
+        If Not reset Then MsgBox("程序段" & NMark & "不存在！", , "数控车模拟精灵提示：") : frmMain.ext()
     End Function
     Public Overridable Function calZ(ByVal y As Single) As Single
         ' A diameter beyond the last contour point gets that point's length; the caller adds W2.

@@ -146,6 +146,10 @@ Public Class Gsk980Tests
         TestStart.Run(0, TestStart.Prg("G00 X40 Z2", "#9=#9+1", "IF [#9 LT 3] GOTO99", "M30"))
         Assert.Equal({"程序段N99不存在！"}, TestStart.Boxes)
         Assert.Equal(1.0F, hzV(9))
+        TestStart.Boxes.Clear() : hzV(9) = 0
+        TestStart.Run(0, TestStart.Prg("G00 X40 Z2", "G65 H02 P#109 Q#109 R1", "G65 H84 P99 Q#109 R3", "M30"))
+        Assert.Equal({"程序段N99不存在！"}, TestStart.Boxes)
+        Assert.Equal(1.0F, hzV(9))
     End Sub
 
     <Fact>
