@@ -60,7 +60,9 @@ Public Class ClsG71
                 Case "Q"c
                     Qn = "N" & cmd
                 Case "F"c
-                    ' The feed may also stand in the second block, as in G71 P10 Q20 U0.5 W0.1 F150.
+                    ' The feed may also stand in the second block, as in G71 P10 Q20 U0.5 W0.1 F150; a
+                    ' feed given by a variable there is not read.
+                    If Not IsNumeric(cmd) Then Continue For
                     If lineAll.mG_98 = "98" Then
                         moveType.Fm0 = CSng(cmd)
                     ElseIf lineAll.mG_98 = "99" Then

@@ -70,6 +70,8 @@ Public Class Gsk980Tests
         Dim t As Double = frmTime.allTime
         TimeTests.timeOf(TestStart.Prg("G98 G00 X42 Z2", "G71 U1 R0.5", "G71 P10 Q20 U0 W0 F300", "N10 G00 X30", "G01 Z-10", "N20 X42", "M30"), 4)
         Assert.Equal(t, frmTime.allTime, 2)
+        TestStart.Run(4, TestStart.Prg("#1=300", "G98 G00 X42 Z2", "G71 U1 R0.5 F300", "G71 P10 Q20 U0 W0 F#1", "N10 G00 X30", "G01 Z-10", "N20 X42", "M30"))
+        TestStart.AssertEnd(42, 2)
     End Sub
 
     <Fact>
