@@ -35,6 +35,7 @@ Public Class ClsG71_928TEa
 
         startN = findN(Pn)
         endN = findN(Qn)
+        If reset Then Exit Sub
 
         ' Q's line must not precede P's.
         ReDim G71Data_1(endN - startN + 1)

@@ -274,6 +274,7 @@ Public Class ClsG71_Hnc
             End Select
         Next
         startN = findN(Pn) : endN = findN(Qn)   ' Get the start and end step number of G71
+        If reset Then Exit Sub
         ReDim G71Data_1(CShort(endN - startN))
         tmpPrg = frmMain.clsRunPrg1.prgLns
         ReDim G71Data_1(CShort(endN - startN))                               ' G71 data

@@ -38,6 +38,7 @@ Public Class ClsG72_928TEa
         ' The contour runs from line P to line Q inclusive; Q must not precede P.
         startN = findN(Pn)
         endN = findN(Qn)
+        If reset Then Exit Sub
         ReDim G71Data_1(endN - startN + 1)
         Dim prgL As String() = frmMain.clsRunPrg1.prgLns
         G71Data_1(0).Gcd = "00"
