@@ -47,6 +47,10 @@ Public Class HncTests
             t(i) = frmTime.allTime
         Next
         Assert.Equal((t(0) + t(2)) / 2, t(1), 2)
+        ' An S given by a variable is passed over, as lineAll does.
+        TestStart.Run(2, TestStart.Prg("%0001", "#1=500", "G94 G00 X50 Z2", "G71 U2 R1 P10 Q20 X0.4 Z0.1 F100 S#1",
+            "N10 G00 X30", "G01 Z-10", "N20 X50", "M30"))
+        TestStart.AssertEnd(50, -10)
     End Sub
 
     ''' <summary>
