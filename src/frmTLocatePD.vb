@@ -287,15 +287,21 @@ Public Class frmTLocatePD
 
     End Sub
 
+    ''' <summary>A position box that is not a number is refused with a message.</summary>
+    Private Function positionsAreNumbers() As Boolean
+        Dim tbs() As TextBox = {TextBox1, TextBox2, TextBox3, TextBox4, TextBox5, TextBox6, TextBox7, TextBox8, TextBox9, TextBox10, TextBox11, TextBox12}
+        If Array.Exists(tbs, Function(t) Not IsNumeric(t.Text)) Then
+            MsgBox("刀具位置必须是数字！", , "数控车模拟精灵提示：")
+            Return False
+        End If
+        Return True
+    End Function
+
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
         reChangeTool = False
         ' A position that is not a number is refused here, as CInt would throw on it. Val below
         ' instead reads a leading number and yields 0 otherwise.
-        Dim tbs() As TextBox = {TextBox1, TextBox2, TextBox3, TextBox4, TextBox5, TextBox6, TextBox7, TextBox8, TextBox9, TextBox10, TextBox11, TextBox12}
-        If Array.Exists(tbs, Function(t) Not IsNumeric(t.Text)) Then
-            MsgBox("刀具位置必须是数字！", , "数控车模拟精灵提示：")
-            Exit Sub
-        End If
+        If Not positionsAreNumbers() Then Exit Sub
         TLocate(0).Y = CInt(TextBox1.Text)
         TLocate(0).X = CInt(TextBox2.Text)
         TLocate(1).Y = CInt(TextBox3.Text)
@@ -355,11 +361,7 @@ Public Class frmTLocatePD
             MsgBox("请先设置好毛坯，显示比例建议设置不大于0.5。")
             Exit Sub
         End If
-        Dim tbs() As TextBox = {TextBox1, TextBox2, TextBox3, TextBox4, TextBox5, TextBox6, TextBox7, TextBox8, TextBox9, TextBox10, TextBox11, TextBox12}
-        If Array.Exists(tbs, Function(t) Not IsNumeric(t.Text)) Then
-            MsgBox("刀具位置必须是数字！", , "数控车模拟精灵提示：")
-            Exit Sub
-        End If
+        If Not positionsAreNumbers() Then Exit Sub
 
         Dim HD, LT As Single
         ' Uses the old TLocate(0).Y, so the tool is erased where it was last drawn. This must run
