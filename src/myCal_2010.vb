@@ -91,7 +91,7 @@ Friend Class myCal_2010
             ' scan. So the span evaluated is always an innermost pair, e.g. "[2*[1+3]]"
             ' reduces "1+3" first.
             For j = 0 To UBound(strFml)
-                If strFml(j) = "[" Or strFml(j) = "(" Then
+                If strFml(j) = "[" Or strFml(j) = "(" Or strFml(j) = "-[" Or strFml(j) = "-(" Then
                     iStart = j : haveStart = True
                 End If
                 If strFml(j) = "]" Or strFml(j) = ")" Then
@@ -102,10 +102,10 @@ Friend Class myCal_2010
                         strSamll(i - iStart - 1) = strFml(i)
                     Next
                     Call calN1_in(strSamll)
-                    ' The bracket's value replaces the opening bracket, and the rest of the
-                    ' span is blanked. Blank tokens are skipped by MDcal and AddCal_in, so the
-                    ' array never has to shrink.
-                    strFml(iStart) = strSamll(0)
+                    ' The bracket's value, negated after a sign ("-["), replaces the opening
+                    ' bracket, and the rest of the span is blanked. Blank tokens are skipped by
+                    ' MDcal and AddCal_in, so the array never has to shrink.
+                    strFml(iStart) = IIf(strFml(iStart).Chars(0) = "-", -strSamll(0), strSamll(0))
                     For i = iStart + 1 To iEnd
                         strFml(i) = ""
                     Next

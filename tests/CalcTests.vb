@@ -28,11 +28,13 @@ Public Class CalcTests
     <Fact>
     Public Sub SignAfterBracketNegatedNegativeVariableAndDeepBrackets()
         ' A minus after "[" left an empty token, "-#3" of a negative #3 gave "--3", and three
-        ' bracket levels inside the outer pair ran past offOutGH's two slots.
+        ' bracket levels inside the outer pair ran past offOutGH's two slots. A sign before a
+        ' bracket left "-[" unread as a bracket.
         Assert.Equal(4.0, calc("[-2+3]*4"), 4)
         hzV(3) = -3
         Assert.Equal(6.0, calc("2*-#3"), 4)
         Assert.Equal(10.0, calc("[[[[1+1]*2]+1]*2]"), 4)
+        Assert.Equal(-3.0, calc("2*-[1+2]+3"), 4)
     End Sub
 
     <Fact>
