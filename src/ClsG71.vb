@@ -19,6 +19,10 @@ Public Class ClsG71
         ' the second holds the U/W finishing allowances and the P/Q sequence numbers.
         Dim cmdLine() As String = Split(frmMain.clsRunPrg1.prgLns(frmMain.clsRunPrg1.runNumber), " ")
         Dim cmdLine2() As String = Split(frmMain.clsRunPrg1.prgLns(frmMain.clsRunPrg1.runNumber + 1), " ")
+        If Line_GSK980New.M98 Then
+            cmdLine = Split(frmMain.clsRunPrg_sub.prgLns(frmMain.clsRunPrg_sub.runNumber), " ")
+            cmdLine2 = Split(frmMain.clsRunPrg_sub.prgLns(frmMain.clsRunPrg_sub.runNumber + 1), " ")
+        End If
         Dim ln1 As lineAll
         Dim tempStr As String
         Dim prgLns1(), cmd As String
@@ -78,6 +82,7 @@ Public Class ClsG71
         ' The array bounds are inclusive, so there is one entry per block from P to Q.
         ReDim G71Data_1(endN - startN)
         prgLns1 = frmMain.clsRunPrg1.prgLns
+        If Line_GSK980New.M98 Then prgLns1 = frmMain.clsRunPrg_sub.prgLns
         ' G7X is cleared while the contour blocks are parsed and restored afterwards. It is stored
         ' as a string and converted back.
         tempStr = Line_GSK980New.G7X
@@ -149,8 +154,10 @@ Public Class ClsG71
         moveType.Dnext = D0 : moveType.Lnext = L0
         moveType.main()
         Dim gotoN = frmMain.clsRunPrg1.runNumber
-        ' The program jumps past the contour blocks so they do not run again as ordinary moves.
-        If (ncType = 3 = False) And endN > 0 Then frmMain.clsRunPrg1.runNumber = endN
+        ' The program, or the subprogram under M98, jumps past the contour blocks so they do not
+        ' run again as ordinary moves.
+        If (ncType = 3 = False) And endN > 0 And Not Line_GSK980New.M98 Then frmMain.clsRunPrg1.runNumber = endN
+        If (ncType = 3 = False) And endN > 0 And Line_GSK980New.M98 Then frmMain.clsRunPrg_sub.runNumber = endN
         outG71 = True
 
     End Sub

@@ -18,6 +18,10 @@ Public Class ClsG71_980TDb
         ' The cycle spans two blocks. The current one holds U, W, R and F, and the next one holds
         ' U, W, P, Q and F.
         lns_s = Split(frmMain.clsRunPrg1.prgLns(frmMain.clsRunPrg1.runNumber + 1), " ")
+        If Line_GSK980New.M98 Then
+            lns = Split(frmMain.clsRunPrg_sub.prgLns(frmMain.clsRunPrg_sub.runNumber), " ")
+            lns_s = Split(frmMain.clsRunPrg_sub.prgLns(frmMain.clsRunPrg_sub.runNumber + 1), " ")
+        End If
 
         Dim i, j, k As Short
         Dim num As String
@@ -78,6 +82,7 @@ Public Class ClsG71_980TDb
         Dim tmpPrg() As String
         Dim aa() As String
         tmpPrg = frmMain.clsRunPrg1.prgLns
+        If Line_GSK980New.M98 Then tmpPrg = frmMain.clsRunPrg_sub.prgLns
         aa = Split(tmpPrg(startN), " ")
         For k = 0 To UBound(aa)
             ' A Z or W word in the first contour block sets G71Au on the engine.
@@ -96,9 +101,9 @@ Public Class ClsG71_980TDb
         Next
         RunG71_2010()
         curRun = frmMain.clsRunPrg1.runNumber
-        ' Execution resumes from the Q block, so the contour blocks are not run again as ordinary
-        ' moves.
-        frmMain.clsRunPrg1.runNumber = endN
+        ' Execution resumes from the Q block, in the subprogram under M98, so the contour blocks
+        ' are not run again as ordinary moves.
+        If Line_GSK980New.M98 Then frmMain.clsRunPrg_sub.runNumber = endN Else frmMain.clsRunPrg1.runNumber = endN
         outG71 = True
         If reset Or Esp Then Line_GSK980New.G7X = 0
     End Sub
@@ -236,6 +241,7 @@ Public Class ClsG71_Hnc
         ' This format carries everything on one block. X and E both set U2, and E also turns G71Au
         ' on.
         lns = Split(frmMain.clsRunPrg1.prgLns(frmMain.clsRunPrg1.runNumber), " ")       ' Get the G code of current line
+        If Line_GSK980New.M98 Then lns = Split(frmMain.clsRunPrg_sub.prgLns(frmMain.clsRunPrg_sub.runNumber), " ")
         D0 = moveType.Dnow : L0 = moveType.Lnow
 
         For i = 0 To UBound(lns)                                        ' Depart the G71 line into segments
@@ -277,6 +283,7 @@ Public Class ClsG71_Hnc
         If reset Then Exit Sub
         ReDim G71Data_1(CShort(endN - startN))
         tmpPrg = frmMain.clsRunPrg1.prgLns
+        If Line_GSK980New.M98 Then tmpPrg = frmMain.clsRunPrg_sub.prgLns
         ReDim G71Data_1(CShort(endN - startN))                               ' G71 data
 
         runNumCmd = New lineAll

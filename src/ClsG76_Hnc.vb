@@ -6,6 +6,7 @@ Public Class ClsG76_Hnc
     Public Overrides Sub main()
 
         Dim prgLns() As String = Split(frmMain.clsRunPrg1.prgLns(frmMain.clsRunPrg1.runNumber), " ")
+        If Line_GSK980New.M98 Then prgLns = Split(frmMain.clsRunPrg_sub.prgLns(frmMain.clsRunPrg_sub.runNumber), " ")
 
         D0 = Dnow
         L0 = Lnow

@@ -49,8 +49,9 @@ Public Class ClsG72
         moveType.Lnext = L0
         moveType.main()
         runNo = frmMain.clsRunPrg1.runNumber
-        ' Jumps execution to endN so the contour block is not run again as ordinary moves.
-        frmMain.clsRunPrg1.runNumber = endN
+        ' Jumps execution, in the subprogram under M98, to endN so the contour block is not run
+        ' again as ordinary moves.
+        If Line_GSK980New.M98 Then frmMain.clsRunPrg_sub.runNumber = endN Else frmMain.clsRunPrg1.runNumber = endN
         outG72 = True
     End Sub
 
@@ -138,7 +139,7 @@ Public Class ClsG73
         moveType.mvType = 0 : moveType.Dnext = D0 : moveType.Lnext = L0
         moveType.main()
         runNo = frmMain.clsRunPrg1.runNumber
-        frmMain.clsRunPrg1.runNumber = endN
+        If Line_GSK980New.M98 Then frmMain.clsRunPrg_sub.runNumber = endN Else frmMain.clsRunPrg1.runNumber = endN
     End Sub
 
 End Class

@@ -104,7 +104,7 @@ Public Class Gsk980Tests
         Assert.Equal(direct, frmTime.allTime, 2)
     End Sub
 
-    ''' <summary>A G76 in a subprogram reads its two blocks from the subprogram.</summary>
+    ''' <summary>A G76 in a subprogram reads its blocks from the subprogram, HNC's one block too.</summary>
     <Fact>
     Public Sub G76InASubprogramThreadsAsInTheMainProgram()
         Dim thread() As String = {"G76 P010060 Q100 R0.1", "G76 X38 Z-8 P1000 Q500 F2", "G00 X42 Z2"}
@@ -116,6 +116,35 @@ Public Class Gsk980Tests
         TimeTests.timeOf(TestStart.Prg("G98 M03 S500 G00 X42 Z2", "M98 P0010", "M30"), 4,
             New Dictionary(Of String, String) From {{"O0010", String.Join(vbCrLf, thread) & vbCrLf & "M99"}})
         Assert.Equal(direct, frmTime.allTime, 2)
+        TimeTests.timeOf(TestStart.Prg("%0001", "M03 S500 G00 X42 Z2", "G76 C1 X38 Z-8 K1 U0.1 V0.1 Q0.5 F2", "M30"), 2)
+        direct = frmTime.allTime
+        TimeTests.timeOf(TestStart.Prg("%0001", "M03 S500 G00 X42 Z2", "M98 P0010", "M30"), 2,
+            New Dictionary(Of String, String) From {{"O0010", "G76 C1 X38 Z-8 K1 U0.1 V0.1 Q0.5 F2" & vbCrLf & "M99"}})
+        Assert.Equal(direct, frmTime.allTime, 2)
+    End Sub
+
+    ''' <summary>
+    ''' G71, G72 and G73 in a subprogram read their blocks and contour from the subprogram and go
+    ''' on after its Q block, as in the main program: GSK980 (ClsG71_980TDb, ClsG73), Fanuc 0i
+    ''' (ClsG71, ClsG72, ClsG73) and HNC (ClsG71_Hnc).
+    ''' </summary>
+    <Fact>
+    Public Sub RoughingCyclesInASubprogramCutAsInTheMainProgram()
+        Dim g71() As String = {"G71 U1 R0.5 F300", "G71 P10 Q20 U0.2 W0.1", "N10 G00 X30", "G01 Z-10", "N20 X42", "G70 P10 Q20"}
+        Dim g72() As String = {"G72 W1 R0.5 F300", "G72 P10 Q20 U0.4 W0.2", "N10 G00 Z-5", "G01 X30", "N20 Z0", "G70 P10 Q20"}
+        Dim g73() As String = {"G73 U2 W0 R2 F300", "G73 P30 Q40 U0 W0", "N30 G00 X32", "N40 G01 Z-8", "G70 P30 Q40"}
+        Dim hnc() As String = {"G71 U1 R1 P10 Q20 X0.4 Z0.1 F100", "N10 G00 X30", "G01 Z-10", "N20 X50"}
+        For Each c In {Tuple.Create(0S, g71, "O0010.CNC"), Tuple.Create(0S, g73, "O0010.CNC"), Tuple.Create(4S, g71, "O0010"),
+                Tuple.Create(4S, g72, "O0010"), Tuple.Create(4S, g73, "O0010"), Tuple.Create(2S, hnc, "O0010")}
+            Dim head As String = If(c.Item1 = 2, "%0001" & vbCrLf & "G94", "G98") & " G00 X50 Z2"
+            TimeTests.timeOf(TestStart.Prg(head, String.Join(vbCrLf, c.Item2), "G00 X60 Z10", "M30"), c.Item1)
+            Dim direct As Double = frmTime.allTime
+            TestStart.Boxes.Clear()
+            TimeTests.timeOf(TestStart.Prg(head, "M98 P0010", "G00 X60 Z10", "M30"), c.Item1,
+                New Dictionary(Of String, String) From {{c.Item3, String.Join(vbCrLf, c.Item2) & vbCrLf & "M99"}})
+            Assert.Empty(TestStart.Boxes)
+            Assert.Equal(direct, frmTime.allTime, 2)
+        Next
     End Sub
 
     ''' <summary>An explicit Z0 ends the groove at Z0.</summary>
