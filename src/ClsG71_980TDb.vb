@@ -73,9 +73,9 @@ Public Class ClsG71_980TDb
                     End If
             End Select
         Next
-        ' findN returns 0 when no block carries the mark, so a missing P or Q makes the range
-        ' start or end at block 0.
+        ' A P or Q block that no line carries stops the run after findN's message.
         startN = findN(Pn) : endN = findN(Qn)
+        If reset Then Exit Sub
         ' There is one entry per contour block, with both ends included. P at block 10 and Q at
         ' block 15 give 6 entries, indexed 0 to 5.
         ReDim G71Data_1(CShort(endN - startN))
@@ -180,7 +180,8 @@ Public Class ClsG71_980TDb
 
     ''' <summary>
     ''' The search runs on the subprogram lines while M98 is active. Only a block's first token is
-    ''' compared, and the first match wins.
+    ''' compared, and the first match wins. A block that no line carries shows a message, once, and
+    ''' stops the run.
     ''' </summary>
     Public Shared Function findN(ByVal NMark As String) As Short
         Dim runPrg() As String = frmMain.clsRunPrg1.prgLns
@@ -193,9 +194,10 @@ Public Class ClsG71_980TDb
             Dim aa() As String = Split(runPrg(F_prg), " ")
             If aa(0) = NMark Then
                 findN = F_prg
-                Exit For
+                Exit Function
             End If
         Next
+        If Not reset Then MsgBox("程序段" & NMark & "不存在！", , "数控车模拟精灵提示：") : frmMain.ext()
     End Function
 
 End Class

@@ -181,6 +181,9 @@ Public Class Gsk980Tests
         TestStart.Run(0, TestStart.Prg("G00 X40 Z2", "G65 H02 P#109 Q#109 R1", "G65 H84 P99 Q#109 R3", "M30"))
         Assert.Equal({"程序段N99不存在！"}, TestStart.Boxes)
         Assert.Equal(1.0F, hzV(9))
+        TestStart.Boxes.Clear()
+        TestStart.Run(0, TestStart.Prg("G98 G00 X50 Z2", "G71 U2 R0.5 F300", "G71 P10 Q99 U0.5 W0.2", "N10 G00 X30", "G01 Z-10", "N20 X42", "M30"))
+        Assert.Equal({"程序段N99不存在！"}, TestStart.Boxes)
     End Sub
 
     <Fact>
