@@ -221,6 +221,7 @@ Public Class MacroFnc_Elf
             End If
             ' A loop inside no other loop is done: the next WHILE finds its own bounds.
             If Not isInWhile Or firstP_W = firstP_W_in Then firstP_W = 0 : firstP_W_in = 0 : end_W = 0 : end_W_in = 0
+            If loopNb = 0 Then MsgBox("END" & DoN & "不存在！", , "数控车模拟精灵提示：") : frmMain.ext() : Exit Sub
             If Line_GSK980New.M98 Then
                 frmMain.clsRunPrg_sub.runNumber = loopNb
             Else

@@ -85,6 +85,7 @@ Public Class macroHzNew
                 If firstP > 0 And firstP < secondP Then
                     If line_HncNew.M98 Then frmMain.clsRunPrg_sub.runNumber = firstP Else frmMain.clsRunPrg1.runNumber = firstP
                 Else
+                    If secondP = 0 Then MsgBox("ENDIF不存在！", , "数控车模拟精灵提示：") : frmMain.ext() : Exit Sub
                     If line_HncNew.M98 Then frmMain.clsRunPrg_sub.runNumber = secondP Else frmMain.clsRunPrg1.runNumber = secondP
                 End If
                 ' isLoop_If records that the true branch ran, so that reaching ELSE skips to
@@ -102,6 +103,7 @@ Public Class macroHzNew
     ''' </summary>
     Public Shared Sub DoElse()
         If isLoop_If Then
+            If secondP = 0 Then MsgBox("ENDIF不存在！", , "数控车模拟精灵提示：") : frmMain.ext() : Exit Sub
             If line_HncNew.M98 Then frmMain.clsRunPrg_sub.runNumber = secondP Else frmMain.clsRunPrg1.runNumber = secondP
         End If
     End Sub
@@ -138,6 +140,7 @@ Public Class macroHzNew
                 isLoop = True
             Else
                 isLoop = False
+                If findWord("ENDW") = 0 Then MsgBox("ENDW不存在！", , "数控车模拟精灵提示：") : frmMain.ext() : Exit Sub
                 If line_HncNew.M98 Then frmMain.clsRunPrg_sub.runNumber = findWord("ENDW") Else frmMain.clsRunPrg1.runNumber = findWord("ENDW")
                 Exit Sub
             End If

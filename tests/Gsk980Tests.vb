@@ -193,6 +193,15 @@ Public Class Gsk980Tests
         TestStart.AssertEnd(34, 10)
     End Sub
 
+    ''' <summary>A false WHILE whose END no line carries stops the run with a message.</summary>
+    <Theory>
+    <InlineData(0)>
+    <InlineData(4)>
+    Public Sub AFalseWhileWithoutItsEndStopsTheRun(ByVal ncType As Short)
+        TestStart.Run(ncType, TestStart.Prg("#1=5", "G00 X40 Z2", "WHILE [#1 LT 3] DO1", "G01 X30 F100", "M30"))
+        Assert.Equal({"END1不存在！"}, TestStart.Boxes)
+    End Sub
+
     ''' <summary>A loop after a finished one runs between its own WHILE and END.</summary>
     <Theory>
     <InlineData(0)>

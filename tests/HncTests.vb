@@ -88,6 +88,20 @@ Public Class HncTests
         TestStart.AssertEnd(30, 8)
     End Sub
 
+    ''' <summary>
+    ''' A false WHILE or IF, or the ELSE after a true IF, whose ENDW or ENDIF no line carries stops
+    ''' the run with a message.
+    ''' </summary>
+    <Fact>
+    Public Sub AFalseWhileOrIfWithoutItsEndStopsTheRun()
+        RunHnc(TestStart.Prg("%0006", "#1=5", "G00 X40 Z2", "WHILE [#1 LT 3]", "G01 X30 F100", "M30"))
+        Assert.Equal({"ENDW不存在！"}, TestStart.Boxes)
+        RunHnc(TestStart.Prg("%0007", "#1=5", "G00 X40 Z2", "IF [#1 EQ 1]", "G00 Z5", "M30"))
+        Assert.Equal({"ENDIF不存在！"}, TestStart.Boxes)
+        RunHnc(TestStart.Prg("%0008", "#1=1", "G00 X40 Z2", "IF [#1 EQ 1]", "G00 Z5", "ELSE", "G00 X20", "M30"))
+        Assert.Equal({"ENDIF不存在！"}, TestStart.Boxes)
+    End Sub
+
     ''' <summary>A false WHILE and a false IF in a subprogram jump to its own ENDW and ELSE.</summary>
     <Fact>
     Public Sub FalseWhileAndIfInASubprogramJumpWithinIt()
