@@ -93,8 +93,8 @@ Public Class Line_GSK980New
                 ' G65 P.. L..: macro call, the arguments stored in hzV as line_FanucNew does.
                 Dim str_L As Int16 = 1
                 Dim str_L_i As Int16
-                Dim strSub, X5USER81 As String
-                X5USER81 = ""
+                Dim strSub, subName As String
+                subName = ""
                 For i As Int16 = 0 To UBound(LineAr)
                     If LineAr(i) = "" Then Continue For
                     strSub = LineAr(i).Substring(1)
@@ -113,11 +113,11 @@ Public Class Line_GSK980New
                         Case "L"c
                             str_L = strSub
                         Case "P"c
-                            X5USER81 = "O" & strSub
+                            subName = "O" & strSub
                     End Select
                 Next
                 isG65_Oi = True
-                doSubPrg(X5USER81, str_L)
+                doSubPrg(subName, str_L)
                 isG65_Oi = False
             End If
             Exit Sub

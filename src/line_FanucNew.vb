@@ -49,7 +49,7 @@ Public Class line_FanucNew
         If strG = "65" Then '执行子程序
 
             Dim str_L As Int16
-            Dim X5USER81 As String
+            Dim subName As String
             Dim str_L_i As Int16
             Dim i As Int16
 
@@ -79,11 +79,11 @@ Public Class line_FanucNew
                     Case "L"c
                         str_L = strSub
                     Case "P"c '5555
-                        X5USER81 = "O" & strSub
+                        subName = "O" & strSub
                 End Select
             Next
 
-            doSubPrg(X5USER81, str_L)
+            doSubPrg(subName, str_L)
 
         End If
         If strG <> "" Then
