@@ -110,7 +110,7 @@ Public Class ClsG71_980TDb
 
     Public Sub getG71Data(ByVal tmpPrg() As String, ByVal startN As Short, ByVal endN As Short)
         Dim i, k As Short, getLns() As String
-        Dim runNum As lineAll
+        Dim runNumCmd As lineAll
         For i = startN To endN
             getLns = Split(tmpPrg(i), " ")
             If i = startN Then
@@ -118,8 +118,8 @@ Public Class ClsG71_980TDb
             Else
                 G71Data_1(i - startN).Dn = G71Data_1(i - 1 - startN).Dn : G71Data_1(i - startN).Ln = G71Data_1(i - 1 - startN).Ln
             End If
-            runNum = New lineAll : runNum.cmdLine = tmpPrg(i)
-            runNum.doCmdLine_71()
+            runNumCmd = New lineAll : runNumCmd.cmdLine = tmpPrg(i)
+            runNumCmd.doCmdLine_71()
             G71Data_1(i - startN).Gcd = lineAll.mG_1
             G71Data_1(i - startN).Dn = lineAll.mD : G71Data_1(i - startN).Ln = lineAll.mL
             G71Data_1(i - startN).Rn = lineAll.mR : G71Data_1(i - startN).Fn = lineAll.mF_70

@@ -196,34 +196,34 @@ Public Class ClsG71_Sms
     ''' Roughing runs in a fresh ClsG71_2010 that gets its own copy of the parameters and contour.
     ''' </summary>
     Public Sub G71_2010()
-        Dim G7X As New ClsG71_2010
+        Dim clsG71_2010_1 As New ClsG71_2010
 
-        G7X.U1 = U1
-        G7X.U2 = U2
-        G7X.G71Au = G71Au
-        G7X.R1 = R1
+        clsG71_2010_1.U1 = U1
+        clsG71_2010_1.U2 = U2
+        clsG71_2010_1.G71Au = G71Au
+        clsG71_2010_1.R1 = R1
 
-        G7X.D0 = D0
-        G7X.L0 = L0
-        G7X.W1 = W1
-        G7X.W2 = W2
+        clsG71_2010_1.D0 = D0
+        clsG71_2010_1.L0 = L0
+        clsG71_2010_1.W1 = W1
+        clsG71_2010_1.W2 = W2
 
         ' Copied field by field into the new object's own array rather than sharing G71Data_1.
-        ReDim G7X.G71Data_1(UBound(G71Data_1))
+        ReDim clsG71_2010_1.G71Data_1(UBound(G71Data_1))
         For i As Short = 0 To UBound(G71Data_1)
-            G7X.G71Data_1(i).Gcd = G71Data_1(i).Gcd
-            G7X.G71Data_1(i).Dn = G71Data_1(i).Dn
-            G7X.G71Data_1(i).Ln = G71Data_1(i).Ln
-            G7X.G71Data_1(i).Rn = G71Data_1(i).Rn
+            clsG71_2010_1.G71Data_1(i).Gcd = G71Data_1(i).Gcd
+            clsG71_2010_1.G71Data_1(i).Dn = G71Data_1(i).Dn
+            clsG71_2010_1.G71Data_1(i).Ln = G71Data_1(i).Ln
+            clsG71_2010_1.G71Data_1(i).Rn = G71Data_1(i).Rn
         Next
 
         Select Case line_SmsNew.G7X
             Case 71
-                G7X.runType = "71"
+                clsG71_2010_1.runType = "71"
             Case 72
-                G7X.runType = "72"
+                clsG71_2010_1.runType = "72"
 
         End Select
-        G7X.main()
+        clsG71_2010_1.main()
     End Sub
 End Class

@@ -245,18 +245,18 @@ Public Class ClsTool_a
 
         '刀45度预铺────排好前一把刀
         '前一把刀
-        Dim iiNow As Int16 = Val(tnext) - 1
-        If iiNow < 1 Then iiNow = 4
+        Dim iiPre As Int16 = Val(tnext) - 1
+        If iiPre < 1 Then iiPre = 4
         For iint = 0 To 13
-            If toolData1(iint).Name = selTools(iiNow - 1) Then
+            If toolData1(iint).Name = selTools(iiPre - 1) Then
                 pts_pre = toolData1(iint).ArData
                 Exit For
             End If
         Next
-        preDiffX = frmTLocate.TLocate(iiNow - 1).X * frmMain.per - tNowOffX
-        preDiffY = frmTLocate.TLocate(iiNow - 1).Y * frmMain.per - tNowOffY
-        tPreOffX = frmTLocate.TLocate(iiNow - 1).X * frmMain.per
-        tPreOffY = frmTLocate.TLocate(iiNow - 1).Y * frmMain.per
+        preDiffX = frmTLocate.TLocate(iiPre - 1).X * frmMain.per - tNowOffX
+        preDiffY = frmTLocate.TLocate(iiPre - 1).Y * frmMain.per - tNowOffY
+        tPreOffX = frmTLocate.TLocate(iiPre - 1).X * frmMain.per
+        tPreOffY = frmTLocate.TLocate(iiPre - 1).Y * frmMain.per
         For i = 0 To UBound(movePts_pre)
             ' Rotates the tool about the centre of the post square. It subtracts the station
             ' offset and the half side, turns the point by 90 degrees, then moves it back to the
@@ -529,16 +529,16 @@ Public Class ClsTool_a
             strFromFile = My.Computer.FileSystem.ReadAllText(frmTool.strToolName, (System.Text.Encoding.Default))
             strArr = Split(strFromFile, vbCrLf)
             '读取自定义刀具数据
-            Dim tData As Single, tName As String, p12(6) As Point, i As Int16
+            Dim tX As Single, tY As String, p12(6) As Point, i As Int16
             Dim stmp() As String
             ' Reads only the first seven lines. Each needs two space-separated tokens, and the
             ' first character of each token is dropped. A shorter file or line throws.
             For i = 0 To 6
                 stmp = Split(strArr(i), " ")
-                tData = stmp(1).Substring(1)
-                tName = stmp(0).Substring(1)
-                p12(i).X = tData
-                p12(i).Y = tName
+                tX = stmp(1).Substring(1)
+                tY = stmp(0).Substring(1)
+                p12(i).X = tX
+                p12(i).Y = tY
             Next i
             toolData1(12).ArData = p12
         End If

@@ -136,8 +136,8 @@ Public Class Line_GSK980New
             Macro980TDb_Elf.doGOTO(keyWord)
             Exit Sub
         End If
-        For L925 As Int16 = 0 To UBound(LineAr)
-            If Left(LineAr(L925), 3) = "END" Then
+        For k As Int16 = 0 To UBound(LineAr)
+            If Left(LineAr(k), 3) = "END" Then
                 Macro980TDb_Elf.DoEndW()
                 Exit Sub
             End If

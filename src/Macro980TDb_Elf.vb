@@ -37,9 +37,9 @@ Public Class Macro980TDb_Elf
             If equalP > 0 Then
                 ' Takes the digits between the mark and "=". For mark & "105=3+2", equalP is 5,
                 ' the index is "105" and the formula is "3+2".
-                Dim val As Int16 = CInt(Microsoft.VisualBasic.Left(strLine.Substring(1), equalP - 2))
+                Dim idx As Int16 = CInt(Microsoft.VisualBasic.Left(strLine.Substring(1), equalP - 2))
                 Dim calStr As String = Microsoft.VisualBasic.Right(strLine, strLine.Length - equalP)
-                hzV(val) = calFml(calStr)
+                hzV(idx) = calFml(calStr)
             End If
         End If
 

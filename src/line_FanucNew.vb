@@ -3,7 +3,7 @@ Public Class line_FanucNew
     Public Overrides Sub Main()
 
         '----- check & exec main pointer setData -------
-        Dim L925 As Int16
+        Dim k As Int16
         Dim strSub As String
 
 
@@ -105,9 +105,9 @@ Public Class line_FanucNew
 
         ' Every word starting with END, such as END1, is handed to DoEndW in turn, and keyWord is
         ' left holding the last one.
-        For L925 = 0 To UBound(LineAr)
-            If LineAr(L925).Length >= 3 AndAlso Left(LineAr(L925), 3) = "END" Then
-                keyWord = LineAr(L925)
+        For k = 0 To UBound(LineAr)
+            If LineAr(k).Length >= 3 AndAlso Left(LineAr(k), 3) = "END" Then
+                keyWord = LineAr(k)
                 MacroFnc_Elf.DoEndW()
             End If
         Next

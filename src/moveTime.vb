@@ -55,16 +55,16 @@ Public Class moveTime
         frmTime.GTimes += 2
     End Sub
     Public Shared Sub lineTime()
-        Dim G1 As Double
-        Dim G2 As Single
+        Dim dist As Double
+        Dim dist2 As Single
         ' Straight-line distance using radius: a radial change of 3 and an L change of 4 give 5.
-        G2 = (moveType.Dnext / 2 - moveType.Dnow / 2) * (moveType.Dnext / 2 - moveType.Dnow / 2)
-        G2 = G2 + (moveType.Lnext - moveType.Lnow) * (moveType.Lnext - moveType.Lnow)
-        G1 = System.Math.Sqrt(G2)
-        lTotal += G1
+        dist2 = (moveType.Dnext / 2 - moveType.Dnow / 2) * (moveType.Dnext / 2 - moveType.Dnow / 2)
+        dist2 = dist2 + (moveType.Lnext - moveType.Lnow) * (moveType.Lnext - moveType.Lnow)
+        dist = System.Math.Sqrt(dist2)
+        lTotal += dist
 
         ' A zero speed gives Infinity here rather than an error.
-        moveT = moveT + G1 / speed
+        moveT = moveT + dist / speed
         frmTime.GTimes += 2
 
     End Sub
