@@ -53,21 +53,21 @@ Public Class ClsG65
             ' Only the last three characters count, and the hundreds digit is dropped: "P#105"
             ' gives x = 105, TDa = 100, Pnumber = 5.
             Dim x As Short = CInt(Right(cmdLine(i + 1), 3))
-            TDa = CShort(x \ 100) * 100
-            Pnumber = CShort(CShort(x) - TDa)
+            TDa = (x \ 100) * 100
+            Pnumber = x - TDa
         End If
     End Sub
     Private Sub doQ(ByVal i As Short)
         If Left(cmdLine(i + 2), 2) = "Q#" Then
             Dim x As Short = CInt(Right(cmdLine(i + 2), 3))
-            TDa = CShort(x \ 100) * 100
-            Qnumber = CShort(CInt(Right(cmdLine(i + 2), 3)) - TDa)
+            TDa = (x \ 100) * 100
+            Qnumber = x - TDa
             Qvalue = hzV(Qnumber)
 
         ElseIf Left(cmdLine(i + 2), 3) = "Q-#" Then
             Dim x As Short = CInt(Right(cmdLine(i + 2), 3))
-            TDa = CShort(x \ 100) * 100
-            Qnumber = CShort(CInt(Right(cmdLine(i + 2), 3)) - TDa)
+            TDa = (x \ 100) * 100
+            Qnumber = x - TDa
             Qvalue = -1 * hzV(Qnumber)
 
 
@@ -108,14 +108,14 @@ Public Class ClsG65
         P1 = 1
         If Left(cmdLine(i + 3), 2) = "R#" Then
             Dim x As Short = CInt(Right(cmdLine(i + 3), 3))
-            TDa = CShort(x \ 100) * 100
-            Rnumber = CShort(CInt(Right(cmdLine(i + 3), 3)) - TDa)
+            TDa = (x \ 100) * 100
+            Rnumber = x - TDa
             Rvalue = hzV(Rnumber)
 
         ElseIf Left(cmdLine(i + 3), 3) = "R-#" Then
             Dim x As Short = CInt(Right(cmdLine(i + 3), 3))
-            TDa = CShort(x \ 100) * 100
-            Rnumber = CShort(CInt(Right(cmdLine(i + 3), 3)) - TDa)
+            TDa = (x \ 100) * 100
+            Rnumber = x - TDa
             Rvalue = -1 * hzV(Rnumber)
 
         ElseIf IsNumeric(cmdLine(i + 3).Substring(1)) Then
@@ -155,56 +155,56 @@ Public Class ClsG65
             Case "H80"
                 ' findN gives the line index of the N label. A missing label stops the run with a
                 ' message.
-                gotoIndex = CShort(ClsG71.findN(NMark))
+                gotoIndex = ClsG71.findN(NMark)
                 Skip = True
-                gotoIndex = CShort(ClsG71.findN(NMark))
+                gotoIndex = ClsG71.findN(NMark)
             Case "H81"
                 ' The values are Singles compared exactly, so a computed value can miss equality
                 ' by rounding.
                 If Qvalue = Rvalue Then
-                    gotoIndex = CShort(ClsG71.findN(NMark))
+                    gotoIndex = ClsG71.findN(NMark)
                     Skip = True
-                    gotoIndex = CShort(ClsG71.findN(NMark))
+                    gotoIndex = ClsG71.findN(NMark)
                 Else
                     Skip = False
                 End If
             Case "H82"
                 If Qvalue <> Rvalue Then
-                    gotoIndex = CShort(ClsG71.findN(NMark))
+                    gotoIndex = ClsG71.findN(NMark)
                     Skip = True
-                    gotoIndex = CShort(ClsG71.findN(NMark))
+                    gotoIndex = ClsG71.findN(NMark)
                 Else
                     Skip = False
                 End If
             Case "H83"
                 If Qvalue > Rvalue Then
-                    gotoIndex = CShort(ClsG71.findN(NMark))
+                    gotoIndex = ClsG71.findN(NMark)
                     Skip = True
-                    gotoIndex = CShort(ClsG71.findN(NMark))
+                    gotoIndex = ClsG71.findN(NMark)
                 Else
                     Skip = False
                 End If
             Case "H84"
                 If Qvalue < Rvalue Then
-                    gotoIndex = CShort(ClsG71.findN(NMark))
+                    gotoIndex = ClsG71.findN(NMark)
                     Skip = True
-                    gotoIndex = CShort(ClsG71.findN(NMark))
+                    gotoIndex = ClsG71.findN(NMark)
                 Else
                     Skip = False
                 End If
             Case "H85"
                 If Qvalue >= Rvalue Then
-                    gotoIndex = CShort(ClsG71.findN(NMark))
+                    gotoIndex = ClsG71.findN(NMark)
                     Skip = True
-                    gotoIndex = CShort(ClsG71.findN(NMark))
+                    gotoIndex = ClsG71.findN(NMark)
                 Else
                     Skip = False
                 End If
             Case "H86"
                 If Qvalue <= Rvalue Then
-                    gotoIndex = CShort(ClsG71.findN(NMark))
+                    gotoIndex = ClsG71.findN(NMark)
                     Skip = True
-                    gotoIndex = CShort(ClsG71.findN(NMark))
+                    gotoIndex = ClsG71.findN(NMark)
                 Else
                     Skip = False
                 End If

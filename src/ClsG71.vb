@@ -199,7 +199,7 @@ Public Class ClsG71
         For i = 0 To UBound(prgLines)
             strTemp = Split(prgLines(i), " ")
             If strTemp(0) = NMark Then
-                findN = CShort(i)
+                findN = i
                 Exit Function
             End If
         Next

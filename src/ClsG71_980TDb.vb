@@ -78,7 +78,7 @@ Public Class ClsG71_980TDb
         If reset Then Exit Sub
         ' There is one entry per contour block, with both ends included. P at block 10 and Q at
         ' block 15 give 6 entries, indexed 0 to 5.
-        ReDim G71Data_1(CShort(endN - startN))
+        ReDim G71Data_1(endN - startN)
         Dim tmpPrg() As String
         Dim aa() As String
         tmpPrg = frmMain.clsRunPrg1.prgLns
@@ -91,7 +91,7 @@ Public Class ClsG71_980TDb
             End If
         Next
         getG71Data(tmpPrg, startN, endN)   '讀取需加工行程式的G-code、座標值、刀號、補償方向；最重要！！
-        ReDim clsG71_2010_1.G71Data_1(CShort(endN - startN))
+        ReDim clsG71_2010_1.G71Data_1(endN - startN)
         ' Only Gcd, Dn, Ln and Rn reach the engine. The feed Fn stays here for the G70 replay.
         For k = 0 To UBound(G71Data_1)
             clsG71_2010_1.G71Data_1(k).Gcd = G71Data_1(k).Gcd
@@ -283,10 +283,10 @@ Public Class ClsG71_Hnc
         Next
         startN = findN(Pn) : endN = findN(Qn)   ' Get the start and end step number of G71
         If reset Then Exit Sub
-        ReDim G71Data_1(CShort(endN - startN))
+        ReDim G71Data_1(endN - startN)
         tmpPrg = frmMain.clsRunPrg1.prgLns
         If Line_GSK980New.M98 Then tmpPrg = frmMain.clsRunPrg_sub.prgLns
-        ReDim G71Data_1(CShort(endN - startN))                               ' G71 data
+        ReDim G71Data_1(endN - startN)                               ' G71 data
 
         runNumCmd = New lineAll
 
@@ -315,7 +315,7 @@ Public Class ClsG71_Hnc
         clsG71_2010_1.D0 = D0
         clsG71_2010_1.L0 = L0
         clsG71_2010_1.W1 = W1 : clsG71_2010_1.W2 = W2
-        ReDim clsG71_2010_1.G71Data_1(CShort(endN - startN))
+        ReDim clsG71_2010_1.G71Data_1(endN - startN)
         For k = 0 To UBound(G71Data_1)
             clsG71_2010_1.G71Data_1(k).Gcd = G71Data_1(k).Gcd
             clsG71_2010_1.G71Data_1(k).Dn = G71Data_1(k).Dn

@@ -395,19 +395,19 @@ Public Class ClsPrj
         tType = temp(1)
         temp = prjF.ReadFields
         '以下是用户自己选择刀具4把，刀具号，位置X,位置Y三类数据，转存于三个数组tName，tLx，tLy
-        ReDim tName(CInt(UBound(temp)))
+        ReDim tName(UBound(temp))
         ' This line has no label, so names start at index 0. The array length follows the saved
         ' tool count, not Tmax.
         For n1 As Short = 0 To UBound(temp)
             tName(n1) = temp(n1)
         Next
         temp = prjF.ReadFields()
-        ReDim tLx(CInt(UBound(temp)))
+        ReDim tLx(UBound(temp))
         For n2 As Short = 0 To UBound(temp)
             tLx(n2) = temp(n2)
         Next
         temp = prjF.ReadFields()
-        ReDim tLy(CInt(UBound(temp)))
+        ReDim tLy(UBound(temp))
         For n3 As Short = 0 To UBound(temp)
             tLy(n3) = temp(n3)
         Next

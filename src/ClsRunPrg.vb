@@ -217,7 +217,7 @@ Public Class ClsRunPrg
             isRunning = False
         Catch ex As Exception
             Dim ss As String
-            ss = ex.Message.ToString
+            ss = ex.Message
             ss &= "；请点击复位键，刀具回参考点，纠正错误后再运行。"
             MsgBox(ss, , "数控车模拟精灵提示：")
             removeData()

@@ -271,7 +271,7 @@ Public Class ClsTool_a
         Dim iiNext As Int16 = tnext + 1
         If iiNext = 5 Then iiNext = 1
         For iint = 0 To 13
-            If toolData1(iint).Name = selTools(Val(iiNext) - 1) Then
+            If toolData1(iint).Name = selTools(iiNext - 1) Then
                 pts_next2 = toolData1(iint).ArData
                 Exit For
             End If
@@ -288,7 +288,7 @@ Public Class ClsTool_a
         Dim iiNextNext As Int16 = tnext + 2
         If iiNextNext > 4 Then iiNextNext = iiNextNext - 4
         For iint = 0 To 13
-            If toolData1(iint).Name = selTools(Val(iiNextNext) - 1) Then
+            If toolData1(iint).Name = selTools(iiNextNext - 1) Then
                 pts_next3 = toolData1(iint).ArData
                 Exit For
             End If
@@ -526,7 +526,7 @@ Public Class ClsTool_a
             MsgBox("自定义刀具文件:" & frmTool.strToolName & vbCrLf & "不存在！以普通外园车刀代替用户自定义刀具。")
             Exit Sub
         Else
-            strFromFile = My.Computer.FileSystem.ReadAllText(frmTool.strToolName, (System.Text.Encoding.Default))
+            strFromFile = My.Computer.FileSystem.ReadAllText(frmTool.strToolName, System.Text.Encoding.Default)
             strArr = Split(strFromFile, vbCrLf)
             '读取自定义刀具数据
             Dim tX As Single, tY As String, p12(6) As Point, i As Int16

@@ -271,7 +271,7 @@ Public Class moveType
             ' Each thread step advances exactly Fm along L, with the sign taken from the direction
             ' of travel.
             StepD = (Math.Abs(Lnext - Lnow) / (Lnext - Lnow)) * Fm
-            For CL = Lnow To Lnext Step CSng(StepD)
+            For CL = Lnow To Lnext Step StepD
                 frmMain.clstool1.showTool(mT, Dnext, CL)
 
                 ' The delay count is inverse to mS. For example, scrawSpeed 1 and mS 1000 give 400
@@ -298,7 +298,7 @@ Public Class moveType
             Dim CD, dir As Single
             dir = Math.Abs(Dnext - Dnow) / (Dnext - Dnow) * Fm
 
-            For CD = Dnow To Dnext Step CSng(dir * 2)
+            For CD = Dnow To Dnext Step dir * 2
                 frmMain.clstool1.showTool(mT, CD, Lnext)
 
                 ms1 = 400000 * MdlVar.scrawSpeed / mS
