@@ -42,15 +42,14 @@ Public Class ClsFmtAll
         Next
         fstr = letr
 
-        Dim arr() As String = Split(fstr, vbNewLine), Larr(UBound(arr)) As String, i2 As Int16, i3 As Int16, i4 As Int16
+        Dim arr() As String = Split(fstr, vbNewLine), Larr(UBound(arr)) As String, i2 As Int16, i3 As Int16
         For i2 = 0 To UBound(arr)           '判断每一行
             If arr(i2) = "" Then Continue For
-            i4 = 0 : arr(i2) = Trim(arr(i2))
+            arr(i2) = Trim(arr(i2))
             ' Lines starting with "/", "(" or ";" are copied unchanged.
             If Left(arr(i2), 1) = "/" Or Left(arr(i2), 1) = "(" Or Left(arr(i2), 1) = ";" Then
                 Larr(i2) = arr(i2)                      '自身不做处理，只一起转换
             Else
-                Dim tarr() As String = Split(arr(i2))
                 ' Mid is 1-based. The first two characters are kept as they are, and the scan
                 ' stops one short of the end so that Mid(i3 + 1) stays in range. The last
                 ' character is appended afterwards.
@@ -97,14 +96,13 @@ Public Class ClsFmtAll
 
         ' Unlike doSpace, this packs the non-empty lines into consecutive slots through
         ' clineCounter. The unused slots at the end are skipped by arr2Str.
-        Dim arr() As String = Split(fstr, vbNewLine), Larr(UBound(arr)) As String, i2 As Int16, i3 As Int16, i4 As Int16, clineCounter As Short = -1
+        Dim arr() As String = Split(fstr, vbNewLine), Larr(UBound(arr)) As String, i2 As Int16, i3 As Int16, clineCounter As Short = -1
         For i2 = 0 To UBound(arr)           '判断每一行
             If arr(i2) = "" Then Continue For
-            clineCounter += 1 : i4 = 0 : arr(i2) = Trim(arr(i2))
+            clineCounter += 1 : arr(i2) = Trim(arr(i2))
             If Left(arr(i2), 1) = "/" Or Left(arr(i2), 1) = "(" Or Left(arr(i2), 1) = ";" Then
                 Larr(clineCounter) = arr(i2)                      '自身不做处理，只一起转换
             Else
-                Dim tarr() As String = Split(arr(i2))
                 Larr(clineCounter) = Left(arr(i2), 2)           '尝试，不加空格 
                 For i3 = 3 To arr(i2).Length - 1                '可能原写法是G1X2Z3
                     If isAdressNew(Mid(arr(i2), i3, 1), Mid(arr(i2), i3 + 1, 1)) Then

@@ -103,7 +103,6 @@ Public Class ClsG71
         lineAll.mF_70 = 0
     End Sub
     Public Shared Sub doEsp()
-        Dim stopV As Short = 0
         My.Application.DoEvents()
         If dataErr Or Esp Then
             frmMain.clsRunPrg1.ln.g7x = 0
@@ -153,7 +152,6 @@ Public Class ClsG71
         moveType.mvType = 0
         moveType.Dnext = D0 : moveType.Lnext = L0
         moveType.main()
-        Dim gotoN = frmMain.clsRunPrg1.runNumber
         ' The program, or the subprogram under M98, jumps past the contour blocks so they do not
         ' run again as ordinary moves.
         If (ncType = 3 = False) And endN > 0 And Not Line_GSK980New.M98 Then frmMain.clsRunPrg1.runNumber = endN

@@ -25,7 +25,6 @@ Public Class ClsG71_980TDb
 
         Dim i, j, k As Short
         Dim num As String
-        Dim curRun As Object
         ' The position before the cycle is kept so that G70 can return to it after the finishing
         ' pass.
         D0 = moveType.Dnow : L0 = moveType.Lnow
@@ -100,7 +99,6 @@ Public Class ClsG71_980TDb
             clsG71_2010_1.G71Data_1(k).Rn = G71Data_1(k).Rn
         Next
         RunG71_2010()
-        curRun = frmMain.clsRunPrg1.runNumber
         ' Execution resumes from the Q block, in the subprogram under M98, so the contour blocks
         ' are not run again as ordinary moves.
         If Line_GSK980New.M98 Then frmMain.clsRunPrg_sub.runNumber = endN Else frmMain.clsRunPrg1.runNumber = endN
@@ -109,10 +107,9 @@ Public Class ClsG71_980TDb
     End Sub
 
     Public Sub getG71Data(ByVal tmpPrg() As String, ByVal startN As Short, ByVal endN As Short)
-        Dim i, k As Short, getLns() As String
+        Dim i As Short
         Dim runNumCmd As lineAll
         For i = startN To endN
-            getLns = Split(tmpPrg(i), " ")
             If i = startN Then
                 G71Data_1(i - startN).Dn = moveType.Dnow : G71Data_1(i - startN).Ln = moveType.Lnow
             Else

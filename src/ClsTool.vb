@@ -109,7 +109,6 @@ Public Class ClsTool
     ''' keeps the previous shape.
     ''' </summary>
     Public Sub showTool(ByVal t As String, ByVal Dnow As Single, ByVal Lnow As Single)
-        Dim fanMR As Boolean = True
         Dim i As Int16
 
         For i = 0 To 12
@@ -175,7 +174,6 @@ Public Class ClsTool
     ''' showTool; t is not used.
     ''' </summary>
     Public Sub clearTool(ByVal t As String, ByVal Dnow As Single, ByVal Lnow As Single)
-        Dim fanMR As Boolean = True
         Dim i As Int16
 
         dy = (Dnow / 2 + frmMain.offHD) * frmMain.per
@@ -248,7 +246,6 @@ Public Class ClsTool
     ''' Unlike clearTool, this fills the whole shape with the background colour.
     ''' </summary>
     Public Sub hideTool(ByVal t As String, ByVal Dnow As Single, ByVal Lnow As Single)
-        Dim fanMR As Boolean = True
         Dim i As Int16
 
 

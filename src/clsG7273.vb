@@ -7,7 +7,6 @@ Public Class ClsG72
         Dim i As Short
         Dim LEnd As Single
         Dim LD As Single
-        Dim runNo As Object
 
         LEnd = G71Data_1(0).Ln + W2
 
@@ -48,7 +47,6 @@ Public Class ClsG72
         moveType.Dnext = D0
         moveType.Lnext = L0
         moveType.main()
-        runNo = frmMain.clsRunPrg1.runNumber
         ' Jumps execution, in the subprogram under M98, to endN so the contour block is not run
         ' again as ordinary moves.
         If Line_GSK980New.M98 Then frmMain.clsRunPrg_sub.runNumber = endN Else frmMain.clsRunPrg1.runNumber = endN
@@ -107,7 +105,6 @@ Public Class ClsG73
         Dim i As Short
         Dim A As Single, B As Single
         Dim LastY1, LastL1 As Single
-        Dim runNo As Object
 
         LastY1 = G71Data_1(0).Ln + W2
         moveType.Dnow = D0 : moveType.Lnow = L0
@@ -138,7 +135,6 @@ Public Class ClsG73
         Next i
         moveType.mvType = 0 : moveType.Dnext = D0 : moveType.Lnext = L0
         moveType.main()
-        runNo = frmMain.clsRunPrg1.runNumber
         If Line_GSK980New.M98 Then frmMain.clsRunPrg_sub.runNumber = endN Else frmMain.clsRunPrg1.runNumber = endN
     End Sub
 

@@ -249,7 +249,6 @@ Friend Class myCal_2010
 
     End Sub
     Private Function AddCal_in() As Double
-        Dim jStart As Short
         Dim e As Short
         Dim Isfirst As Boolean
         Dim n1, mk As String
@@ -268,7 +267,6 @@ Friend Class myCal_2010
                     If Isfirst = False Then
                         calA = CDbl(n1)
                         Isfirst = True
-                        jStart = e
                     Else
                         calB = CDbl(n1)
                         If mk = "+" Or mk = "-" Then
