@@ -162,8 +162,7 @@ Public Class ClsG71_Sms
                 ReDim Preserve G71Data_1(UBound(lines) - 1)
             End If
         Catch ex As Exception
-            Dim errStr As String = ex.Message.ToString
-            MsgBox(errStr)
+            MsgBox(ex.Message)
             frmMain.ext()
         End Try
     End Sub

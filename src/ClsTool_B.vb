@@ -109,13 +109,12 @@ Public Class ClsTool_b
         tB.Dispose()
         If Not hidePDB Then
 
-            Dim color As Color = Color.FromArgb(70, 0, 0, 255)
             Dim s!, L!
             s = frmTLocatePD.TLocate(Val(t) - 1).X * frmMain.per
             L = frmTLocatePD.TLocate(Val(t) - 1).Y * frmMain.per
             With frmMain.PictureBox2
                 .Parent = frmMain.PictureBox1
-                .BackColor = color
+                .BackColor = Color.FromArgb(70, 0, 0, 255)
                 .Visible = True
                 ' Implicit text-to-number conversion throws InvalidCastException on non-numeric
                 ' input.
@@ -246,8 +245,7 @@ Public Class ClsTool_b
             frmMain.ext()
             Exit Sub
         End If
-        Dim mtStr$ = mT
-        Dim m_t As Short = Val(mtStr)
+        Dim m_t As Short = Val(mT)
         ' Selecting the tool already mounted leaves Dnow and Lnow unchanged.
         If Val(t) = m_t Then
             Exit Sub

@@ -113,7 +113,6 @@ Public Class ClsTool_a
 
     Public Sub showTool(ByVal t As String, ByVal Dnow As Single, ByVal Lnow As Single)
         Dim strTNow As String = moveType.mT
-        Dim sol As Boolean = True
 
         T90Data(strTNow, t, Dnow, Lnow)
         ' hindTool True fills only the mirrored outline and traces the normal one in the
@@ -141,7 +140,7 @@ Public Class ClsTool_a
                 End If
                 pdata.Dispose()
 
-            Case sol
+            Case True
                 If highSpeed = False Then
                     frmMain.gr.FillPolygon(Brushes.Red, movePtsMR)
                 Else

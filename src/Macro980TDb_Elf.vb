@@ -455,7 +455,6 @@ Public Class Macro980TDb_Elf
     ''' </summary>
     Public Shared Function IfExpr(ByVal strExpr As String) As Boolean
 
-        Dim isIF As Boolean
         Dim Any1, Any2 As String
 
         strExpr = Trim(strExpr)
@@ -498,9 +497,7 @@ Public Class Macro980TDb_Elf
         any2Val = calFml(Any2)
 
 
-        isIF = doComp(any1Val, any2Val, compMark)
-
-        IfExpr = isIF
+        IfExpr = doComp(any1Val, any2Val, compMark)
     End Function
 
     Public Shared Function doComp(ByVal a As Double, ByVal b As Double, ByVal mk As String) As Boolean

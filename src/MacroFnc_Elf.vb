@@ -249,10 +249,8 @@ Public Class MacroFnc_Elf
             idx = frmMain.clsRunPrg1.runNumber
         End If
 
-        Dim tmpidx As Short
-        tmpidx = idx
         Dim i, j As Short
-        For i = tmpidx To UBound(prgLines)
+        For i = idx To UBound(prgLines)
             cmdLine = Split(prgLines(i), " ")
 
             For j = 0 To UBound(cmdLine)
@@ -269,7 +267,7 @@ Public Class MacroFnc_Elf
                     If isWhile Then
                         If end_W_in = 0 Then
                             end_W_in = i
-                            If firstP_W_in = tmpidx Then Exit Sub
+                            If firstP_W_in = idx Then Exit Sub
                         Else
                             end_W = i
                             Exit Sub
@@ -387,10 +385,7 @@ Public Class MacroFnc_Elf
         cA = calFml(fmlA)
         cB = calFml(fmlB)
 
-        Dim tmpLogic As Boolean
-        tmpLogic = doComp(cA, cB, compMark)
-
-        Return tmpLogic
+        Return doComp(cA, cB, compMark)
 
     End Function
 

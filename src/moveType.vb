@@ -21,8 +21,7 @@ Public Class moveType
         ' shared initializer runs only once.
         fV = 1 / frmMain.per
 
-        Dim sP0 As Single = Fm0
-        Select Case sP0
+        Select Case Fm0
             Case Is <= 50
                 sp = 0.25
             Case 51 To 80
