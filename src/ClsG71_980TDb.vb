@@ -280,7 +280,6 @@ Public Class ClsG71_Hnc
         Next
         startN = findN(Pn) : endN = findN(Qn)   ' Get the start and end step number of G71
         If reset Then Exit Sub
-        ReDim G71Data_1(endN - startN)
         tmpPrg = frmMain.clsRunPrg1.prgLns
         If Line_GSK980New.M98 Then tmpPrg = frmMain.clsRunPrg_sub.prgLns
         ReDim G71Data_1(endN - startN)                               ' G71 data

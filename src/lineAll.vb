@@ -641,12 +641,12 @@ Public Class lineAll
         For i2 As Short = 1 To prgTimes
             frmMain.clsRunPrg_sub.runPrg()
             ' On reset, clsRunPrg_sub is left set.
-            If reset = True Then Line_GSK980New.M98 = False : Line_GSK980New.M98 = False : Exit Sub
+            If reset = True Then Line_GSK980New.M98 = False : Exit Sub
         Next
 
         '5.10d
         frmMain.clsRunPrg_sub = Nothing
-        Line_GSK980New.M98 = False : Line_GSK980New.M98 = False
+        Line_GSK980New.M98 = False
         '  5.10d
     End Sub
 
