@@ -345,9 +345,9 @@ Public Class frmTLocatePD
         If locateIsDone Then Exit Sub
         TLocate(0).Y = 50
         TLocate(0).X = 0
-        TLocate(1).Y = 100 + 50
+        TLocate(1).Y = 150
         TLocate(1).X = 0
-        TLocate(2).Y = 200 + 50
+        TLocate(2).Y = 250
         TLocate(2).X = 0
         TLocate(3).Y = 350
         TLocate(3).X = 0
