@@ -157,14 +157,12 @@ Public Class ClsG65
                 ' message.
                 gotoIndex = ClsG71.findN(NMark)
                 Skip = True
-                gotoIndex = ClsG71.findN(NMark)
             Case "H81"
                 ' The values are Singles compared exactly, so a computed value can miss equality
                 ' by rounding.
                 If Qvalue = Rvalue Then
                     gotoIndex = ClsG71.findN(NMark)
                     Skip = True
-                    gotoIndex = ClsG71.findN(NMark)
                 Else
                     Skip = False
                 End If
@@ -172,7 +170,6 @@ Public Class ClsG65
                 If Qvalue <> Rvalue Then
                     gotoIndex = ClsG71.findN(NMark)
                     Skip = True
-                    gotoIndex = ClsG71.findN(NMark)
                 Else
                     Skip = False
                 End If
@@ -180,7 +177,6 @@ Public Class ClsG65
                 If Qvalue > Rvalue Then
                     gotoIndex = ClsG71.findN(NMark)
                     Skip = True
-                    gotoIndex = ClsG71.findN(NMark)
                 Else
                     Skip = False
                 End If
@@ -188,7 +184,6 @@ Public Class ClsG65
                 If Qvalue < Rvalue Then
                     gotoIndex = ClsG71.findN(NMark)
                     Skip = True
-                    gotoIndex = ClsG71.findN(NMark)
                 Else
                     Skip = False
                 End If
@@ -196,7 +191,6 @@ Public Class ClsG65
                 If Qvalue >= Rvalue Then
                     gotoIndex = ClsG71.findN(NMark)
                     Skip = True
-                    gotoIndex = ClsG71.findN(NMark)
                 Else
                     Skip = False
                 End If
@@ -204,7 +198,6 @@ Public Class ClsG65
                 If Qvalue <= Rvalue Then
                     gotoIndex = ClsG71.findN(NMark)
                     Skip = True
-                    gotoIndex = ClsG71.findN(NMark)
                 Else
                     Skip = False
                 End If
